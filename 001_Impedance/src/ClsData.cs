@@ -2581,7 +2581,7 @@ namespace Impedance
 
                         for (int i = 0; i <= ModulePublic.Impedance_data_length - 1; i++)
                         {
-                            w.Write(ModulePublic.data_time[i]);
+                            w.Write(ModulePublic.T_data[i]);
                         }
                     }
 
@@ -2599,7 +2599,7 @@ namespace Impedance
                         {
                             // SSI events carry no bflag. ReadSSI_DATA leaves it false, and the
                             // checks that filter on bflag then skip these events.
-                            w.Write(ModulePublic.Event_array[i].index);
+                            w.Write(ModulePublic.Event_array[i].index * (ModulePublic.szDataVersion == "SSI" ? 1 : ModulePublic.Impedance_fz));
                             w.Write(ModulePublic.Event_array[i].event_id);
                             w.Write(ModulePublic.Event_array[i].sEventName);
                             w.Write(ModulePublic.Event_array[i].sDaytime);
@@ -2659,10 +2659,12 @@ namespace Impedance
                         ModulePublic.Impedance_channel_number = ModulePublic.MedPICatheter.INumber;
                         ModulePublic.RunChannels = ModulePublic.pH_channel_number + ModulePublic.Impedance_channel_number;
                         ModulePublic.pH_data = new float[ModulePublic.pH_sensor_number][];
+                        ModulePublic.pH_voltage = new float[ModulePublic.pH_sensor_number][];
 
                         for (int i = 0; i <= ModulePublic.pH_sensor_number - 1; i++)
                         {
                             ModulePublic.pH_data[i] = new float[(int)ModulePublic.pH_data_length];
+                            ModulePublic.pH_voltage[i] = new float[(int)ModulePublic.pH_data_length];
                         }
 
                         ModulePublic.data_time = new long[(int)ModulePublic.pH_data_length * 64];
@@ -2798,10 +2800,12 @@ namespace Impedance
                         ModulePublic.Impedance_channel_number = ModulePublic.MedPICatheter.INumber;
                         ModulePublic.RunChannels = ModulePublic.pH_channel_number + ModulePublic.Impedance_channel_number;
                         ModulePublic.pH_data = new float[ModulePublic.pH_sensor_number][];
+                        ModulePublic.pH_voltage = new float[ModulePublic.pH_sensor_number][];
  
                         for (int i = 0; i <= ModulePublic.pH_sensor_number - 1; i++)
                         {
                             ModulePublic.pH_data[i] = new float[(int)ModulePublic.pH_data_length];
+                            ModulePublic.pH_voltage[i] = new float[(int)ModulePublic.pH_data_length];
                         }
 
                         ModulePublic.data_time = new long[(int)ModulePublic.pH_data_length * 50];
@@ -2940,13 +2944,13 @@ namespace Impedance
                                 ModulePublic.RunChannels = ModulePublic.pH_channel_number + ModulePublic.Impedance_channel_number;
                                
                                
+                                ModulePublic.P_data = new float[ModulePublic.Impedance_channel_number][];
+                                ModulePublic.pH_data = new float[ModulePublic.pH_channel_number][];
+                                ModulePublic.pH_voltage = new float[ModulePublic.pH_channel_number][];
                                 if (ModulePublic.Impedance_data_length > 0)
                                 {
                                     for (int i = 0; i <= ModulePublic.Impedance_channel_number - 1; i++)
                                     {
-                                        // P_data and pH_data are filled here but not allocated at
-                                        // the outer level. Earlier code must have left arrays with
-                                        // enough rows.
                                         ModulePublic.P_data[i] = new float[ModulePublic.Impedance_data_length];
                                         for (int j = 0; j <= ModulePublic.Impedance_data_length - 1; j++)
                                         {
@@ -2956,6 +2960,7 @@ namespace Impedance
                                     for (int i = 0; i <= ModulePublic.pH_channel_number - 1; i++)
                                     {
                                         ModulePublic.pH_data[i] = new float[ModulePublic.Impedance_data_length-1+1];
+                                        ModulePublic.pH_voltage[i] = new float[ModulePublic.Impedance_data_length];
                                         for (int j = 0; j <= ModulePublic.Impedance_data_length - 1; j++)
                                         {
                                             ModulePublic.pH_data[i][j] = r.ReadSingle();
@@ -2966,6 +2971,7 @@ namespace Impedance
                                     {
                                         ModulePublic.data_time[i] = r.ReadInt64();
                                     }
+                                    ModulePublic.T_data = ModulePublic.data_time;
                                 }
 
                                 s = r.ReadString();

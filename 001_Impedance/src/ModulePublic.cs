@@ -775,7 +775,7 @@ namespace Impedance
         //存储当前查看的doctor ID,Option ID, File ID(AddnewID(),InsertDataAnalysisResultData())
         public static string CurrentlyDoctorId = "";
         public static string CurrentlyOptionId = "";
-        public static string CurrentlyFileId = "";
+        public static string CurrentlyFileId => current_patient.studyId;
         public static string version = "";
         public static string CurrentlyFileOptionTime = "";
         public static string HospitalName = "";//医疗机构名称
