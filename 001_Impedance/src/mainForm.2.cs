@@ -688,9 +688,7 @@ namespace Impedance
                 if (saveFileDialog1.ShowDialog() == DialogResult.OK)
                 {
                     string path = saveFileDialog1.FileName;
-                    // overwrite is false, so saving over an existing file throws. Nothing here
-                    // catches that exception.
-                    File.Copy(localdatapath, path,false);
+                    File.Copy(localdatapath, path,true);
                     MessageBox.Show("数据导出成功！", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Information);
                 }
                 else

@@ -1112,8 +1112,8 @@ namespace Impedance
                         mySR.WriteLine("");
 
                         // Impedance rows are numbered from 60000000 and hold one integer column
-                        // per channel. The loop stops one sample before the end of channel 0.
-                        for (int i = 0; i < ModulePublic.Impedance_data[0].Length - 1; i++)
+                        // per channel.
+                        for (int i = 0; i < ModulePublic.Impedance_data[0].Length; i++)
                         {
                             StrLine = (60000000 + i).ToString();
                             for (int j = 0; j <= ModulePublic.Impedance_channel_number - 1; j++)
