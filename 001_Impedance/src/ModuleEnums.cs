@@ -171,12 +171,8 @@ namespace Impedance
 	    [Description("卧位结束")]卧位结束 = 1002,
 	    [Description("进餐开始")]进餐开始 = 1003,
 	    [Description("进餐结束")]进餐结束 = 1004,
-        /// <summary>
-        /// The two drinking codes carry the meal descriptions, so ConvertEnumToString returns the
-        /// meal text for 1103 and 1104.
-        /// </summary>
-        [Description("进餐开始")]喝水开始 = 1103,
-        [Description("进餐结束")]喝水结束 = 1104,
+        [Description("喝水开始")]喝水开始 = 1103,
+        [Description("喝水结束")]喝水结束 = 1104,
 	    [Description("烧心")]烧心 = 1006,
 	    [Description("吃药")]吃药 = 1009,
 
