@@ -878,6 +878,7 @@ namespace Impedance
                 //查找病人信息
                 FindPatientinfo();
                 pHDisplayForm frm = new pHDisplayForm();
+                frm.isOpenFile = true;
                 frm.ShowDialog();
                 frm.Dispose();
 
