@@ -2972,6 +2972,8 @@ namespace Impedance
                                         ModulePublic.data_time[i] = r.ReadInt64();
                                     }
                                     ModulePublic.T_data = ModulePublic.data_time;
+                                    ModulePublic.Impedance_data = ModulePublic.P_data;
+                                    ModulePublic.pH_data_length = ModulePublic.Impedance_data_length;
                                 }
 
                                 s = r.ReadString();

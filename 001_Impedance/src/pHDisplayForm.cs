@@ -480,11 +480,11 @@ namespace Impedance
             // points per screen.
             disp_width = PictureWave.Width - r_right - 100;
             NumericX.Maximum = ModulePublic.pH_data_length;
-            // Value is set before Minimum, so Minimum is applied to a value that already equals
-            // it; the maximum is the total data length.
+            // Minimum is set before Value, so a plot narrower than at the last load still fits;
+            // the maximum is the total data length.
+            NumericX.Minimum = disp_width;
             NumericX.Value = disp_width;
             NumericX.Increment = disp_width;
-            NumericX.Minimum = disp_width;
             ModulePublic.display_x = disp_width;
 
             // The reticle starts in the middle of the data area, offset by the 100-pixel left
