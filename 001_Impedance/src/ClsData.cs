@@ -2945,6 +2945,7 @@ namespace Impedance
                                
                                
                                 ModulePublic.P_data = new float[ModulePublic.Impedance_channel_number][];
+                                ModulePublic.Impedance_data = new float[ModulePublic.Impedance_channel_number][];
                                 ModulePublic.pH_data = new float[ModulePublic.pH_channel_number][];
                                 ModulePublic.pH_voltage = new float[ModulePublic.pH_channel_number][];
                                 if (ModulePublic.Impedance_data_length > 0)
@@ -2956,6 +2957,7 @@ namespace Impedance
                                         {
                                             ModulePublic.P_data[i][j] = r.ReadSingle();
                                         }
+                                        ModulePublic.Impedance_data[i] = (float[])ModulePublic.P_data[i].Clone();
                                     }
                                     for (int i = 0; i <= ModulePublic.pH_channel_number - 1; i++)
                                     {
@@ -2972,7 +2974,6 @@ namespace Impedance
                                         ModulePublic.data_time[i] = r.ReadInt64();
                                     }
                                     ModulePublic.T_data = ModulePublic.data_time;
-                                    ModulePublic.Impedance_data = ModulePublic.P_data;
                                     ModulePublic.pH_data_length = ModulePublic.Impedance_data_length;
                                 }
 
