@@ -412,6 +412,12 @@ namespace DevExpress.XtraBars
                 strip.Text = bar.Text;
                 strip.Dock = DockStyle.Top;
                 foreach (LinkPersistInfo info in bar.LinksPersistInfo) AddLink(strip.Items, info, kind);
+                if (kind == StripKind.Toolbar)
+                {
+                    // The strip does not grow by itself to its tallest (large-image) button.
+                    strip.AutoSize = false;
+                    strip.Height = strip.Items.Cast<ToolStripItem>().Select(i => i.GetPreferredSize(Size.Empty).Height + 6).DefaultIfEmpty(25).Max();
+                }
                 DockStyle edge = bar.DockStyle == BarDockStyle.Bottom ? DockStyle.Bottom : DockStyle.Top;
                 BarDockControl host = DockControls.FirstOrDefault(d => d.Dock == edge);
                 if (host != null)
@@ -434,6 +440,7 @@ namespace DevExpress.XtraBars
             if (info.BeginGroup && items.Count > 0) items.Add(new ToolStripSeparator());
             BarItemLink link = info.Item.Attach(info, kind);
             items.Add(link.Visual);
+            info.Item.UpdateVisual(link);
             return link;
         }
     }

@@ -195,8 +195,18 @@ namespace DevExpress.XtraGrid.Views.Base
             }
         }
 
-        public void BeginInit() { }
-        public void EndInit() { }
+        internal bool Initializing;
+
+        /// <summary>Column changes between BeginInit and EndInit are laid out once, at EndInit.</summary>
+        public void BeginInit() { Initializing = true; }
+
+        public void EndInit()
+        {
+            Initializing = false;
+            OnLayoutChanged();
+        }
+
+        internal virtual void OnLayoutChanged() { }
     }
 
     public class CellValueChangedEventArgs : EventArgs
@@ -247,9 +257,9 @@ namespace DevExpress.XtraGrid.Views.Grid
             CellValueChanging?.Invoke(this, e);
         }
 
-        internal void OnLayoutChanged()
+        internal override void OnLayoutChanged()
         {
-            if (GridControl != null && GridControl.MainView == this) GridControl.RebuildColumns();
+            if (!Initializing && GridControl != null && GridControl.MainView == this) GridControl.RebuildColumns();
         }
 
         /// <summary>Rows are not sorted or grouped, so a row handle is the index in the data source's list.</summary>
