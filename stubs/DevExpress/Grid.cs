@@ -94,6 +94,13 @@ namespace DevExpress.XtraGrid
             if (bs != null && row >= 0 && row < bs.Count && bs.Position != row) bs.Position = row;
         }
 
+        protected override void OnCellMouseDown(DataGridViewCellMouseEventArgs e)
+        {
+            // A right click focuses the row first, so that the context menu acts on it.
+            if (e.Button == MouseButtons.Right && e.RowIndex >= 0 && e.ColumnIndex >= 0) CurrentCell = this[e.ColumnIndex, e.RowIndex];
+            base.OnCellMouseDown(e);
+        }
+
         protected override void OnCellClick(DataGridViewCellEventArgs e)
         {
             base.OnCellClick(e);
