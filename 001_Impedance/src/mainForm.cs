@@ -272,7 +272,7 @@ namespace Impedance
         private void GetPerson()
         {
             //医生
-            OleDbDataReader reader = personBusiness.GetPerson("医师");
+            System.Data.Common.DbDataReader reader = personBusiness.GetPerson("医师");
             if (reader != null)
             {
                 if (reader.HasRows)
@@ -287,7 +287,7 @@ namespace Impedance
                 reader.Close();
             }
             //操作者
-            OleDbDataReader reader1 = personBusiness.GetPerson("操作者");
+            System.Data.Common.DbDataReader reader1 = personBusiness.GetPerson("操作者");
             if (reader1 != null)
             {
                 if (reader1.HasRows)

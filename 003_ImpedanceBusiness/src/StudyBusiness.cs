@@ -95,7 +95,7 @@ namespace ImpedanceBusiness
         public bool ExistsStudy(string code)
         {
             string strSQL = "select * from study where 病人编号='" + SqlText(code) + "'";
-            OleDbDataReader dr = EvtatroDataAccess.OleHelper.GetReader(strSQL, "");
+            System.Data.Common.DbDataReader dr = EvtatroDataAccess.OleHelper.GetReader(strSQL, "");
             // The reader is never closed here, and a null reader from GetReader would throw.
             if (dr.Read()) { return true; }
             else { return false; }
@@ -112,9 +112,8 @@ namespace ImpedanceBusiness
                 int iID = 10000;
                 string strSQL = "select max(CInt(操作编号)) as 操作编号 from study";
                 DataTable dt = EvtatroDataAccess.OleHelper.GetTable(strSQL, "study", 1, 10000);
-                // On an empty table max() gives one row holding DBNull; ToString then gives "",
-                // Convert.ToInt32 throws, and the catch returns 0.
-                if (dt != null && dt.Rows.Count > 0)
+                // On an empty table max() gives one row holding DBNull, which keeps 10000.
+                if (dt != null && dt.Rows.Count > 0 && dt.Rows[0]["操作编号"] != DBNull.Value)
                 {
                     iID = Convert.ToInt32(dt.Rows[0]["操作编号"].ToString()) + 1;
                 }
@@ -175,7 +174,7 @@ namespace ImpedanceBusiness
                 int studyID = GetStudyID();
                 string date = DateTime.Now.ToString("yyyy-MM-dd");
                 string sql = string.Format("select * from DiagnoseReport where 操作编号='{0}'", SqlText(currentlyFileId));
-                OleDbDataReader dr = EvtatroDataAccess.OleHelper.GetReader(sql, "");
+                System.Data.Common.DbDataReader dr = EvtatroDataAccess.OleHelper.GetReader(sql, "");
                 // Updates the existing report for this examination, otherwise inserts one, so each
                 // 操作编号 should have only a single report. Patient, name and doctor are written only
                 // on insert.
@@ -201,7 +200,7 @@ namespace ImpedanceBusiness
         public bool ExistsDiagnoseReport(string currentlyFileId)
         {
            string sql = string.Format("select * from DiagnoseReport where 操作编号='{0}'", SqlText(currentlyFileId));
-           OleDbDataReader dr = EvtatroDataAccess.OleHelper.GetReader(sql, "");
+           System.Data.Common.DbDataReader dr = EvtatroDataAccess.OleHelper.GetReader(sql, "");
             if (dr != null && dr.Read()) { return true; }
             else { return false; }
         }

@@ -9,7 +9,7 @@ namespace ImpedanceBusiness
         public static bool ExistsTable(string tableName)
         {
             string strSql = "SELECT Count(*) AS RTab FROM MSysObjects WHERE (MSysObjects.Name = '" + EscapeSql(tableName) + "')";
-            OleDbDataReader odr = OleHelper.GetReader(strSql);
+            System.Data.Common.DbDataReader odr = OleHelper.GetReader(strSql);
             if (odr != null && odr.Read() && Convert.ToInt32(odr[0]) > 0)
             {
                 return true;
@@ -33,7 +33,7 @@ namespace ImpedanceBusiness
             try
             {
                 string strSql = "SELECT TOP 1 * FROM [" + TableName + "]";
-                OleDbDataReader reader = OleHelper.GetReader(strSql);
+                System.Data.Common.DbDataReader reader = OleHelper.GetReader(strSql);
                 for (int c = 0; c < reader.FieldCount; c++)
                 {
 
