@@ -9,7 +9,6 @@ using System.Data;
 using System.Data.Common;
 using System.Globalization;
 using System.IO;
-using System.Text;
 using System.Text.RegularExpressions;
 using Mono.Data.Sqlite;
 
@@ -76,40 +75,27 @@ namespace Jet
             return table;
         }
 
-        /// <summary>Turns the Jet-only forms of a statement into SQLite's.</summary>
+        /// <summary>Turns the Jet-only forms of a statement into SQLite's; text literals stay as they are.</summary>
         public static string ToSqlite(string sql)
         {
             // SELECT TOP n ... → SELECT ... LIMIT n
             Match top = Regex.Match(sql, @"^(\s*select\s+)top\s+(\d+)\s+", RegexOptions.IgnoreCase);
             if (top.Success)
                 sql = top.Groups[1].Value + sql.Substring(top.Length).TrimEnd().TrimEnd(';') + " LIMIT " + top.Groups[2].Value;
-            // ID AUTOINCREMENT → ID INTEGER, which the table's PRIMARY KEY(ID) makes the row id
-            sql = Regex.Replace(sql, @"\bAUTOINCREMENT\b", "INTEGER", RegexOptions.IgnoreCase);
-            return JoinText(sql);
-        }
-
-        // '+' beside a text literal joins text in Jet: it becomes '||'. Literals are copied as they are.
-        static string JoinText(string sql)
-        {
-            var sb = new StringBuilder();
-            bool inText = false;
-            for (int i = 0; i < sql.Length; i++)
+            string[] parts = sql.Split('\'');
+            for (int i = 0; i < parts.Length; i += 2)
             {
-                char c = sql[i];
-                if (c == '\'') inText = !inText;
-                if (c == '+' && !inText && (Neighbour(sql, i, -1) == '\'' || Neighbour(sql, i, 1) == '\''))
-                    sb.Append("||");
-                else
-                    sb.Append(c);
+                string p = parts[i];
+                // ID AUTOINCREMENT → ID INTEGER, which the table's PRIMARY KEY(ID) makes the row id
+                p = Regex.Replace(p, @"\bAUTOINCREMENT\b", "INTEGER", RegexOptions.IgnoreCase);
+                // RIGHT is a keyword in SQLite: call the function by its quoted name
+                p = Regex.Replace(p, @"\bRight(?=\s*\()", "[Right]", RegexOptions.IgnoreCase);
+                // '+' beside a text literal joins text in Jet
+                if (i > 0) p = Regex.Replace(p, @"^(\s*)\+", "$1||");
+                if (i < parts.Length - 1) p = Regex.Replace(p, @"\+(\s*)$", "||$1");
+                parts[i] = p;
             }
-            return sb.ToString();
-        }
-
-        static char Neighbour(string s, int i, int step)
-        {
-            for (i += step; i >= 0 && i < s.Length; i += step)
-                if (!char.IsWhiteSpace(s[i])) return s[i];
-            return '\0';
+            return string.Join("'", parts);
         }
 
         internal static string Text(object value)

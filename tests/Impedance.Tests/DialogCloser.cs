@@ -1,0 +1,53 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+
+namespace Impedance.Tests
+{
+    /// <summary>
+    /// While alive, closes every modal dialog (MessageBox.Show, Form.ShowDialog) that opens on the
+    /// thread that made it, answering <see cref="Answer"/>, and records its text and caption.
+    /// Create it on the test's thread: a WinForms timer polls Application.OpenForms inside the
+    /// dialog's own message loop.
+    /// </summary>
+    public sealed class DialogCloser : IDisposable
+    {
+        private readonly Timer timer = new Timer { Interval = 20 };
+
+        /// <summary>The result given to each dialog (default OK); may be changed between dialogs.</summary>
+        public DialogResult Answer { get; set; }
+
+        /// <summary>Message text of each closed message box (a form's Text for other dialogs), in order.</summary>
+        public List<string> Texts { get; } = new List<string>();
+
+        /// <summary>Caption of each closed dialog, in order.</summary>
+        public List<string> Captions { get; } = new List<string>();
+
+        public DialogCloser(DialogResult answer = DialogResult.OK)
+        {
+            Answer = answer;
+            timer.Tick += (s, e) => CloseModal();
+            timer.Start();
+        }
+
+        private void CloseModal()
+        {
+            foreach (Form form in Application.OpenForms.OfType<Form>().ToList())
+            {
+                if (!form.Modal || !form.Visible || form.IsDisposed) continue;
+                FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
+                Texts.Add(text != null ? (string)text.GetValue(form) : form.Text);
+                Captions.Add(form.Text);
+                form.DialogResult = Answer;
+            }
+        }
+
+        public void Dispose()
+        {
+            timer.Stop();
+            timer.Dispose();
+        }
+    }
+}
