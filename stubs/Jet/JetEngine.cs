@@ -82,12 +82,15 @@ namespace Jet
             Match top = Regex.Match(sql, @"^(\s*select\s+)top\s+(\d+)\s+", RegexOptions.IgnoreCase);
             if (top.Success)
                 sql = top.Groups[1].Value + sql.Substring(top.Length).TrimEnd().TrimEnd(';') + " LIMIT " + top.Groups[2].Value;
+            bool create = Regex.IsMatch(sql, @"^\s*create\s+table\b", RegexOptions.IgnoreCase);
             string[] parts = sql.Split('\'');
             for (int i = 0; i < parts.Length; i += 2)
             {
                 string p = parts[i];
                 // ID AUTOINCREMENT → ID INTEGER, which the table's PRIMARY KEY(ID) makes the row id
                 p = Regex.Replace(p, @"\bAUTOINCREMENT\b", "INTEGER", RegexOptions.IgnoreCase);
+                // Jet compares text without regard to case
+                if (create) p = Regex.Replace(p, @"\b(TEXT|LONGTEXT|MEMO)\b(\s*\(\s*\d+\s*\))?", "$0 COLLATE NOCASE", RegexOptions.IgnoreCase);
                 // RIGHT is a keyword in SQLite: call the function by its quoted name
                 p = Regex.Replace(p, @"\bRight(?=\s*\()", "[Right]", RegexOptions.IgnoreCase);
                 // '+' beside a text literal joins text in Jet

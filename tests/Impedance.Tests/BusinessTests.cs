@@ -34,6 +34,7 @@ namespace Impedance.Tests
 
                 Assert.True(users.LoginUser("doc", "pw'1"));
                 Assert.True(users.LoginUser("13800000000", "pw'1"));
+                Assert.True(users.LoginUser("DOC", "pw'1"));
                 Assert.False(users.LoginUser("doc", "wrong"));
                 Assert.Equal(1, users.ExistsUser("other", "13800000000", out msg));
                 Assert.Equal("手机号已注册!", msg);

@@ -29,4 +29,4 @@ CREATE TABLE ELECTRODE(电极编号 TEXT(50),电极名称 TEXT(50),规格型号 
 CREATE TABLE CALIBRATIONFLUID(校准液组号 TEXT(50),名称 TEXT(50),校准液组规格 TEXT(50),PH值1 TEXT(20),PH值2 TEXT(20),日期 TEXT(20),状态 TEXT(20));
 
 -- 系统表：数据库中的表和视图
-CREATE VIEW MSysObjects AS SELECT name AS Name, type AS Type FROM sqlite_master WHERE type IN ('table','view');
+CREATE VIEW MSysObjects AS SELECT name COLLATE NOCASE AS Name, type AS Type FROM sqlite_master WHERE type IN ('table','view');
