@@ -9,7 +9,6 @@ using ImpedanceBusiness;
 using Model;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
-using PH_Report_DLL;
 using DevExpress.XtraBars;
 using DevExpress.XtraEditors;
 using DevExpress.XtraGrid.Columns;

@@ -9,7 +9,6 @@ using System.Drawing.Imaging;
 
 using DevExpress.XtraCharts;
 using DevExpress.Utils.Drawing;
-using PH_Report_DLL;
 using ImpedanceBusiness;
 using DevExpress.Skins;
 

@@ -1,7 +1,5 @@
 using DevExpress.XtraEditors;
 using Newtonsoft.Json;
-using PH_Report_DLL;
-using PH_Report_DLL.PythonReport;
 using System;
 using System.Collections.Generic;
 using System.Data;

@@ -7,7 +7,6 @@ using Newtonsoft.Json;
 using DevExpress.XtraBars;
 using System.Linq;
 using System.Drawing.Drawing2D;
-using PH_Report_DLL;
 using Model;
 
 namespace Impedance
