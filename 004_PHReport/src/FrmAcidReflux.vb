@@ -28,8 +28,7 @@ Public Class FrmAcidReflux
             refluxBool = True
         End If
 
-        ' On False nothing is stored, and ReportFetchRecord would then read an unset
-        ' RefluxProperty.
+        ' On False nothing is stored, and ReportFetchRecord then lists no episodes.
         If refluxProperty.GetLength(1) <> 8 Then
             MessageBox.Show("refluxProperty 第二维数组长度不够，必须初始化为 allPatientInfo(n,7) ！")
             Return False
@@ -95,7 +94,7 @@ Public Class FrmAcidReflux
 
         Dim row As DataRow = Nothing
 
-        For i As Integer = 0 To strPatientInfo.RefluxProperty.GetLength(0) - 1
+        For i As Integer = 0 To If(strPatientInfo.RefluxProperty Is Nothing, 0, strPatientInfo.RefluxProperty.GetLength(0)) - 1
             row = modePh.NewRow()
             row("xh") = strPatientInfo.RefluxProperty(i, 0)
             row("startTime") = strPatientInfo.RefluxProperty(i, 1)
@@ -163,6 +162,17 @@ Public Class FrmAcidReflux
 
         End If
 
+    End Sub
+
+    '载入报表模板并显示
+    Private Sub FrmAcidReflux_Load(ByVal sender As Object, ByVal e As EventArgs)
+        xmlLoad()
+        Report.LoadFromFile(System.IO.Path.Combine(Application.StartupPath, "ph_acid_reflux.grf"))
+        AddHandler Report.Initialize, AddressOf ReportInitialize
+        AddHandler Report.FetchRecord, AddressOf ReportFetchRecord
+        AddHandler Report.ShowPreviewWnd, AddressOf ReportShowPreviewWnd
+        AxGRDisplayViewer1.Report = Report
+        AxGRDisplayViewer1.Start()
     End Sub
 
     '报表打印

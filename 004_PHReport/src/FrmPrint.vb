@@ -171,6 +171,41 @@ Public Class FrmPrint
         Return True
     End Function
 
+    ''' <summary>
+    ''' 读取报告设置，载入模板（食管或咽喉），挂接报表事件，并在查看器中显示报告。
+    ''' </summary>
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As EventArgs)
+        xmlLoad()
+        xmlLoadDetail(sCatheterType)
+        MenuStrip1.Visible = Not bToolbarHide
+
+        Report.LoadFromFile(System.IO.Path.Combine(Application.StartupPath, If(isLRP, "ph_report_LPR.grf", "ph_report.grf")))
+        RReportListRefluxResult = Report.ControlByName("SubRefluxResult").AsSubReport.Report
+        RReportListRefluxResult_GAS = Report.ControlByName("SubRefluxResultGAS").AsSubReport.Report
+        RReportList = Report.ControlByName("SubLogList").AsSubReport.Report
+        RReportListReflux = Report.ControlByName("SubRefluxList").AsSubReport.Report
+        RReportListRefluxRelate = Report.ControlByName("SubRefluxRelateList").AsSubReport.Report
+
+        If isLRP Then
+            AddHandler Report.Initialize, AddressOf ReportInitialize_LRP
+        Else
+            AddHandler Report.Initialize, AddressOf ReportInitialize
+        End If
+        AddHandler Report.ShowPreviewWnd, AddressOf ReportShowPreviewWnd
+        AddHandler Report.ExportBegin, AddressOf Report_ExportBegin
+        AddHandler Report.ExportEnd, AddressOf Report_ExportEnd
+        AddHandler RReportListRefluxResult.FetchRecord, AddressOf ReportFetchRecord
+        AddHandler RReportListRefluxResult_GAS.FetchRecord, AddressOf ReportFetchRecord_GAS
+        AddHandler RReportList.FetchRecord, AddressOf LogListFetchRecord
+        AddHandler RReportListReflux.Initialize, AddressOf RefluxListInitialize
+        AddHandler RReportListReflux.FetchRecord, AddressOf RefluxListFetchRecord
+        AddHandler RReportListRefluxRelate.Initialize, AddressOf RefluxRelateListInitialize
+        AddHandler RReportListRefluxRelate.FetchRecord, AddressOf RefluxRelateListFetchRecord
+
+        AxGRPrintViewer1.Report = Report
+        AxGRPrintViewer1.Start()
+    End Sub
+
     Private Sub Report_ExportEnd(ByVal pOptionObject As grproLib.IGRExportOption)
 
     End Sub
