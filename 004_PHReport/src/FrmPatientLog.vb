@@ -138,7 +138,7 @@ Public Class FrmPatientLog
 
         txtHzNum.Text = strPatientInfo.HzNum
         txtHospNum.Text = strPatientInfo.HospNum
-        Dim detectTime As String = strPatientInfo.DetectionDate.ToString.Trim
+        Dim detectTime As String = If(strPatientInfo.DetectionDate, "").Trim
         ' Drops everything after the last space, e.g. "A B C" shows as "A B". A value with no
         ' inner space is shown whole.
         txtDetectionDate.Text = If(detectTime.LastIndexOf(" "c) > 0, detectTime.Substring(0, detectTime.LastIndexOf(" "c)), detectTime)

@@ -177,6 +177,7 @@ Public Class FrmPrint
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As EventArgs)
         xmlLoad()
         xmlLoadDetail(sCatheterType)
+        SetDefaultReportPatient()
         MenuStrip1.Visible = Not bToolbarHide
 
         Report.LoadFromFile(System.IO.Path.Combine(Application.StartupPath, If(isLRP, "ph_report_LPR.grf", "ph_report.grf")))

@@ -209,7 +209,7 @@ Module Module1
     ''' </summary>
     Public Function GetPatientFields() As DataTable
         Dim patientBus As ImpedanceBusiness.PatientBusiness = New ImpedanceBusiness.PatientBusiness
-        Dim reader As OleDbDataReader = patientBus.GetPatientReader
+        Dim reader As System.Data.Common.DbDataReader = patientBus.GetPatientReader
 
         Dim table As DataTable = New DataTable
         table.Columns.Add("fieldName", GetType(String))

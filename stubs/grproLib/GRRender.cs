@@ -158,7 +158,7 @@ namespace grproLib
             {
                 using (var font = new Font("宋体", op.Size * dpi / 72f, op.Bold ? FontStyle.Bold : FontStyle.Regular, GraphicsUnit.Pixel))
                 using (var sf = new StringFormat { Alignment = op.Center ? StringAlignment.Center : StringAlignment.Near, LineAlignment = StringAlignment.Center })
-                    g.DrawString(op.Text, font, Brushes.Black, rect, sf);
+                    g.DrawString(op.Text, font, Brushes.Black, RectangleF.Inflate(rect, -0.1f * k, 0), sf);
             }
             if (op.Border) g.DrawRectangle(Pens.Black, rect.X, rect.Y, rect.Width, rect.Height);
             if (op.LeftLine) g.DrawLine(Pens.Black, rect.X, rect.Y, rect.X, rect.Bottom);

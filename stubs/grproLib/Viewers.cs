@@ -85,6 +85,7 @@ namespace grproLib
         {
             foreach (var item in toolbar.Items.OfType<ToolStripItem>().Where(i => Equals(i.Tag, type)).ToArray())
                 toolbar.Items.Remove(item);
+            toolbar.Visible = toolbar.Items.Count > 0;
         }
 
         public void BeginInit() { }
