@@ -17,7 +17,7 @@ Public Class ReportTests
         If Path.GetFullPath(here).TrimEnd("/"c) <> Path.GetFullPath(Application.StartupPath).TrimEnd("/"c) Then
             Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Report"))
             For Each file As String In Directory.GetFiles(Path.Combine(here, "Report")).Concat(Directory.GetFiles(here, "*.grf"))
-                IO.File.Copy(file, Path.Combine(Application.StartupPath, file.Substring(here.Length)), True)
+                IO.File.Copy(file, Path.Combine(Application.StartupPath, file.Substring(here.TrimEnd("/"c).Length + 1)), True)
             Next
         End If
     End Sub
@@ -69,7 +69,8 @@ Public Class ReportTests
     End Function
 
     Private Shared Function OpenPrint(ByVal name As String, ByVal catheter As String, Optional ByVal resultRows As Integer = 3) As FrmPrint
-        Module1.frmSetupType = False
+        ' 与 FrmMain 打开打印窗体时一样，先退出报表设置的预览状态
+        GetType(FrmPrint).Assembly.GetType("PH_Report.Module1").GetField("frmSetupType").SetValue(Nothing, False)
         Dim f As New FrmPrint
         Assert.True(Fill(f, name, catheter, resultRows))
         Handler(f, "Form1_Load")
