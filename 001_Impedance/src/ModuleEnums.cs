@@ -190,4 +190,24 @@ namespace Impedance
     #endregion
     
     }
+
+    /// <summary>反流的酸度类型</summary>
+    public enum AcidType { Acidly = 1, WeakAcidly = 2, Alkalic = 3 }
+
+    /// <summary>阻抗反流类型：液体、气体、混合</summary>
+    public enum ImpedanceRefluxType { Liq_Reflux = 1, Gas_Reflux = 2, Liq_Gas_Reflux = 3 }
+
+    /// <summary>下载时写入数据库的事件编号（开始记录之外与 EventMessage 相同）</summary>
+    public enum PhEvent
+    {
+        Start = 0xFF,
+        Sleep = (int)ModuleEnums.EventMessage.卧位开始,
+        Sleep_End = (int)ModuleEnums.EventMessage.卧位结束,
+        Eat = (int)ModuleEnums.EventMessage.进餐开始,
+        Eat_End = (int)ModuleEnums.EventMessage.进餐结束,
+        Reflux = (int)ModuleEnums.EventMessage.烧心,
+        Drug = (int)ModuleEnums.EventMessage.吃药,
+        Self = (int)ModuleEnums.EventMessage.自定义,
+        Cough = (int)ModuleEnums.EventMessage.咳嗽
+    }
 }

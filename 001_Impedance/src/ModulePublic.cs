@@ -1004,5 +1004,19 @@ namespace Impedance
                                                            78,23,66};
         //交替出现
         public static bool bCloudDisplay = false;
+
+        /// <summary>体位统计：与 StatisticalEvent 的 iEventCount 下标一致</summary>
+        public enum AchPhStatTime { Upright = 0, Supine = 1, WaitingForMeal = 2 }
+        /// <summary>反流酸度：1 酸反流，2 弱酸反流，3 非酸反流</summary>
+        public enum enumAcidReflux { AcidReflux = (int)AcidType.Acidly, WeaklyAcidReflux = (int)AcidType.WeakAcidly, NoAcidReflux = (int)AcidType.Alkalic }
+        /// <summary>FindPeaks 的分析类型：0 反流，1 气体吞咽，2 蠕动</summary>
+        public enum AIFlag { AIFewFlash = 0, AIAlot = 1, AIPeristalsis = 2 }
+        /// <summary>各通道反流类型不同时的混合类型</summary>
+        public enum enumRefluxType { MainProximalRefluxAndDistalReflux = (int)ImpedanceRefluxType.Liq_Gas_Reflux }
+        public enum EventIndex
+        {
+            I1001_PatinetOnPositionLying = (int)ModuleEnums.EventMessage.卧位开始,
+            I1002_PatinetOnPositionStanding = (int)ModuleEnums.EventMessage.卧位结束
+        }
     }
 }

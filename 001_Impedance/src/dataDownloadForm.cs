@@ -552,7 +552,7 @@ namespace Impedance
             string strDate = DateTime.Now.ToShortDateString();
 
             Stream writeFilestream = null;
-            bool bflag = clsData.MedkineticWrite_DataV14(strDate, currentPath, "download", writeFilestream);
+            bool bflag = clsData.SolmenoWrite_DataV14(strDate, currentPath, "download", writeFilestream);
             if (bflag)
             {
                 //成功时候的操作

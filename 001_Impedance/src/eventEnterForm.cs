@@ -8,7 +8,6 @@ using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Impedance;
 using DevExpress.XtraEditors;
-using DevExpress.XtraGrid.Views.Grid.ViewInfo;
 
 using Newtonsoft.Json;
 

@@ -13,7 +13,6 @@ using PH_Report_DLL;
 using DevExpress.XtraBars;
 using DevExpress.XtraEditors;
 using DevExpress.XtraGrid.Columns;
-using DevExpress.Utils.Menu;
 using System.Configuration;
 
 namespace Impedance

@@ -1,14 +1,10 @@
 using System.Drawing;
 using System.Windows.Forms;
-using Impedance.Types;
 using DevExpress.XtraEditors;
-using DevExpress.XtraSplashScreen;
 using Impedance.Forms;
 using Microsoft.VisualBasic;
 using System.Drawing.Imaging;
 
-using DevExpress.XtraCharts;
-using DevExpress.Utils.Drawing;
 using PH_Report_DLL;
 using ImpedanceBusiness;
 using DevExpress.Skins;

@@ -13,7 +13,6 @@ using System.Media;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using static System.Collections.Specialized.BitVector32;
-using differenceFiles;
 using System.Web.UI.WebControls;
 
 namespace Impedance

@@ -17,9 +17,7 @@ using System.Web.Mail;
 using ImpedanceBusiness;
 using DevExpress.XtraEditors.Repository;
 using Model;
-using DevExpress.XtraGrid.Localization;
 using PH_Report;
-using Model.ModelPH;
 using DevExpress.XtraGrid.Views.Grid;
 using DevExpress.XtraGrid.Columns;
 

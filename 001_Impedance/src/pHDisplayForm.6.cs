@@ -4,13 +4,9 @@ using System.Windows.Forms;
 using DevExpress.XtraBars;
 using DevExpress.XtraEditors;
 using DevExpress.XtraEditors.Controls;
-using DevExpress.XtraTab;
 using Microsoft.VisualBasic;
-using DevExpress.XtraBars.Navigation;
 using ImpedanceBusiness;
 using Model;
-using EntityModel;
-using Impedance.cloud.business;
 using PH_Report;
 using System.Linq;
 using DevExpress.XtraGrid.Columns;
@@ -78,7 +74,7 @@ namespace Impedance
                                 ModulePublic.bCalBaseLine = false;
                                 iniVartable(ModulePublic.p_PatientID, ModulePublic.PatientName, fileOpenDialog.FileName);
                                 fdisplayDatalength = ModulePublic.Impedance_data_length;
-                                ModulePublic.r_dataStart = 0L;
+                                ModulePublic.r_dataStart = 0;
                                 bFlag = true;
                             }
                         }
@@ -94,7 +90,7 @@ namespace Impedance
                             {
                                 iniVartable(ModulePublic.p_PatientID, ModulePublic.PatientName, fileOpenDialog.FileName);
                                 fdisplayDatalength = ModulePublic.Impedance_data_length;
-                                ModulePublic.r_dataStart = 0L;
+                                ModulePublic.r_dataStart = 0;
                                 bFlag = true;
                             }
 
@@ -114,7 +110,7 @@ namespace Impedance
                             // sample count divided by sampling rate. Example: 864000 samples at 10
                             // Hz gives 86400 s. The other paths skip InsertDataphmFile as well.
                             ModulePublic.collection_time = ModulePublic.Impedance_data_length / ModulePublic.Impedance_fz;
-                            ModulePublic.r_dataStart = 0L;
+                            ModulePublic.r_dataStart = 0;
                             bFlag = true;
 
                             ChangeDisplayZoom("Zoom100");

@@ -1,4 +1,3 @@
-using DevExpress.Data.Helpers;
 using System.Windows.Forms;
 
 namespace Impedance

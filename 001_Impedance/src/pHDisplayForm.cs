@@ -242,22 +242,6 @@ namespace Impedance
         private System.Drawing.Rectangle[] AcidRefluxRect;
         private int[] iAcidRefluxIndex;
 
-        public struct CurrentEventMark
-        {
-            /// <summary>
-            /// 判断类型
-            /// </summary>
-            public int iType;
-            /// <summary>
-            /// 该类型对应下按时间排序的病人号，如果有就将下标保存，没有为-1
-            /// </summary>
-            public int[] iPatientIndex;
-            public int iPatientIndexSum;
-            /// <summary>
-            /// 该类型对应下按时间排序的病人日志号，如果有就将下标保存，没有为-1
-            /// </summary>
-            public int[] iPatientLogIndex;
-        }
         private CurrentEventMark[] eventMark;
 
 

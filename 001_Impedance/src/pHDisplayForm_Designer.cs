@@ -534,7 +534,7 @@ namespace Impedance
                     {
                         sfx2 = (int)rect_x + 5;
                         sfT = rects[rects.Length - 1].Top + rects[rects.Length - 1].Height;
-                        pot_y2 = sfT + (int)ratio * 2 + 20 - 5;
+                        var pot_y2 = sfT + (int)ratio * 2 + 20 - 5;
 
                         rect = new Rectangle(Convert.ToInt32(rect_x), pot_y2 + 10, Convert.ToInt32(m_w), Convert.ToInt32(20));
                         LineBrush = new System.Drawing.Drawing2D.LinearGradientBrush(rect, Color.White, Color.FromArgb(150, 150, 150), System.Drawing.Drawing2D.LinearGradientMode.BackwardDiagonal);
