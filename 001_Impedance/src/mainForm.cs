@@ -455,8 +455,8 @@ namespace Impedance
         private void bdnPatient_ItemClicked(object sender, ToolStripItemClickedEventArgs e)
         {
             // The buttons are told apart by their display text, so these strings must match the
-            // navigator item captions exactly. Every branch checks the bounds before calling
-            // LoadData, which reloads the same filtered query.
+            // navigator item captions exactly. Every branch checks the bounds, then puts the new
+            // page into the page box, which LoadData reads, and reloads the same filtered query.
             if (e.ClickedItem.Text == "上一页")
             {
                
@@ -466,7 +466,7 @@ namespace Impedance
                 }
                 else
                 {
-                    iPageCurrent = iPageCurrent - 1;
+                    bindingNavigatorPositionItem.Text = (iPageCurrent - 1).ToString();
                     LoadData();
                 }
             }
@@ -479,7 +479,7 @@ namespace Impedance
                 }
                 else
                 {
-                    iPageCurrent = iPageCurrent + 1;
+                    bindingNavigatorPositionItem.Text = (iPageCurrent + 1).ToString();
                     LoadData();
                 }
             }
@@ -493,7 +493,7 @@ namespace Impedance
                 }
                 else
                 {
-                    iPageCurrent = 1;
+                    bindingNavigatorPositionItem.Text = "1";
                     LoadData();
                 }
             }
@@ -506,7 +506,7 @@ namespace Impedance
                 }
                 else
                 {
-                    iPageCurrent = iPages;
+                    bindingNavigatorPositionItem.Text = iPages.ToString();
                     LoadData();
                 }
             }
