@@ -12,7 +12,6 @@ using Newtonsoft.Json.Linq;
 using DevExpress.XtraBars;
 using DevExpress.XtraEditors;
 using DevExpress.XtraGrid.Columns;
-using DevExpress.Utils.Menu;
 using System.Configuration;
 
 namespace Impedance
