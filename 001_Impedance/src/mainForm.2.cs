@@ -144,6 +144,30 @@ namespace Impedance
 		}
         private void submenuExport_ItemClick(object sender, DevExpress.XtraBars.ItemClickEventArgs e)
         {
+            try
+            {
+                DateTime date1 = Convert.ToDateTime(edtDate1.Text);
+                DateTime date2 = Convert.ToDateTime(edtDate2.Text);
+                SaveFileDialog saveFileDialog1 = new SaveFileDialog();
+                saveFileDialog1.Title = "检查列表导出";
+                saveFileDialog1.Filter = "Excel files (*.xls)|*.xls";
+                saveFileDialog1.FileName = "检查列表" + date1.ToString("yyyyMMdd") + "-" + date2.ToString("yyyyMMdd") + ".xls";
+                if (saveFileDialog1.ShowDialog() == DialogResult.OK)
+                {
+                    DataTable dt = new StudyBusiness().exportPatientStudy(date1, date2);
+                    if (dt == null)
+                    {
+                        CommonHelper.ShowMessage("检查列表导出失败！", "信息提示");
+                        return;
+                    }
+                    OutputExcel(dt, saveFileDialog1.FileName);
+                    CommonHelper.ShowMessage("检查列表导出成功，共" + dt.Rows.Count.ToString() + "条！", "信息提示");
+                }
+            }
+            catch (Exception ex)
+            {
+                CommonHelper.ShowMessage(ex.Message, "信息提示");
+            }
         }
 
         private void barCalibration_ItemClick(object sender, DevExpress.XtraBars.ItemClickEventArgs e)
@@ -643,26 +667,44 @@ namespace Impedance
             System.Data.DataTable dt = null;
             try
             {
-                // The Jet 4.0 provider with Excel 8.0 reads the .xls format. It needs a 32-bit
-                // process. Without HDR=NO, the first sheet row is consumed as column names, so the
-                // header search above works on the rows after it.
-                string strConn = @"Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path + ";Extended Properties=Excel 8.0;";
-                using (OleDbConnection conn = new OleDbConnection(strConn))
+                // The first sheet is read as the Excel driver read it: its first row gives the
+                // column names, so the header search above works on the rows after it. Numbers
+                // come back as double, dates as yyyy-MM-dd text, other cells as text. If there is
+                // no sheet, GetSheetAt throws and this method returns null.
+                using (FileStream fs = File.OpenRead(Path))
                 {
-                    conn.Open();
-                    System.Data.DataTable sheetNames = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, null);
-                    string[] excelSheets = new string[sheetNames.Rows.Count];
-                    for (int i = 0; i < sheetNames.Rows.Count; i++)
-                    {
-                        excelSheets[i] = sheetNames.Rows[i]["TABLE_NAME"].ToString();
-                    }
-                    // Only the first table returned by the schema is read. If no sheet is found,
-                    // excelSheets[0] throws, and this method returns null.
-                    string strSql = string.Format("select * from [{0}]", excelSheets[0]);
-                    OleDbDataAdapter sqlada = new OleDbDataAdapter(strSql, strConn);
+                    NPOI.SS.UserModel.ISheet sheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0);
                     dt = new System.Data.DataTable();
-                    sqlada.Fill(dt);
-                    conn.Close();
+                    int iColumns = 0;
+                    for (int i = sheet.FirstRowNum; i <= sheet.LastRowNum; i++)
+                    {
+                        if (sheet.GetRow(i) != null)
+                            iColumns = Math.Max(iColumns, (int)sheet.GetRow(i).LastCellNum);
+                    }
+                    NPOI.SS.UserModel.IRow header = sheet.GetRow(sheet.FirstRowNum);
+                    for (int c = 0; c < iColumns; c++)
+                    {
+                        string name = header == null || header.GetCell(c) == null ? "" : header.GetCell(c).ToString();
+                        dt.Columns.Add(string.IsNullOrEmpty(name) || dt.Columns.Contains(name) ? "F" + (c + 1) : name, typeof(object));
+                    }
+                    for (int i = sheet.FirstRowNum + 1; i <= sheet.LastRowNum; i++)
+                    {
+                        DataRow dr = dt.NewRow();
+                        NPOI.SS.UserModel.IRow row = sheet.GetRow(i);
+                        for (int c = 0; row != null && c < iColumns; c++)
+                        {
+                            NPOI.SS.UserModel.ICell cell = row.GetCell(c);
+                            if (cell == null) continue;
+                            NPOI.SS.UserModel.CellType type = cell.CellType == NPOI.SS.UserModel.CellType.Formula ? cell.CachedFormulaResultType : cell.CellType;
+                            if (type == NPOI.SS.UserModel.CellType.Numeric)
+                                dr[c] = NPOI.SS.UserModel.DateUtil.IsCellDateFormatted(cell) ? (object)cell.DateCellValue.Value.ToString("yyyy-MM-dd") : cell.NumericCellValue;
+                            else if (type == NPOI.SS.UserModel.CellType.String)
+                                dr[c] = cell.StringCellValue;
+                            else if (type == NPOI.SS.UserModel.CellType.Boolean)
+                                dr[c] = cell.BooleanCellValue;
+                        }
+                        dt.Rows.Add(dr);
+                    }
                 }
             }
             catch (Exception)
@@ -670,6 +712,31 @@ namespace Impedance
 
             }
             return dt;
+        }
+        /// <summary>
+        /// 表格写入Excel(.xls)，第一行为列名
+        /// </summary>
+        public static void OutputExcel(System.Data.DataTable dt, string Path)
+        {
+            NPOI.HSSF.UserModel.HSSFWorkbook book = new NPOI.HSSF.UserModel.HSSFWorkbook();
+            NPOI.SS.UserModel.ISheet sheet = book.CreateSheet(dt.TableName);
+            NPOI.SS.UserModel.IRow header = sheet.CreateRow(0);
+            for (int c = 0; c < dt.Columns.Count; c++)
+            {
+                header.CreateCell(c).SetCellValue(dt.Columns[c].ColumnName);
+            }
+            for (int i = 0; i < dt.Rows.Count; i++)
+            {
+                NPOI.SS.UserModel.IRow row = sheet.CreateRow(i + 1);
+                for (int c = 0; c < dt.Columns.Count; c++)
+                {
+                    row.CreateCell(c).SetCellValue(dt.Rows[i][c].ToString());
+                }
+            }
+            using (FileStream fs = File.Create(Path))
+            {
+                book.Write(fs);
+            }
         }
         private void ToolStripMenuItem_Export_Click(object sender, EventArgs e)
         {
