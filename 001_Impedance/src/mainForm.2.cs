@@ -719,7 +719,7 @@ namespace Impedance
         public static void OutputExcel(System.Data.DataTable dt, string Path)
         {
             NPOI.HSSF.UserModel.HSSFWorkbook book = new NPOI.HSSF.UserModel.HSSFWorkbook();
-            NPOI.SS.UserModel.ISheet sheet = book.CreateSheet(dt.TableName);
+            NPOI.SS.UserModel.ISheet sheet = book.CreateSheet("Sheet1");
             NPOI.SS.UserModel.IRow header = sheet.CreateRow(0);
             for (int c = 0; c < dt.Columns.Count; c++)
             {
