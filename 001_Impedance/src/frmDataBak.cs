@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using System.Windows.Forms;
 using DevExpress.XtraEditors;
+using EvtatroDataAccess;
 
 namespace Impedance
 {
@@ -41,7 +42,7 @@ namespace Impedance
             try
             {
                 // 数据库路径取连接串的Data Source，数据文件在其上一级目录的phfiles下
-                string dbFile = ModulePublic.strConnAccess.Substring(ModulePublic.strConnAccess.IndexOf("Data Source=") + 12).Replace('\\', Path.DirectorySeparatorChar);
+                string dbFile = OleHelper.ConnectionString.Substring(OleHelper.ConnectionString.IndexOf("Data Source=") + 12).Replace('\\', Path.DirectorySeparatorChar);
                 string phPath = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(dbFile)), "phfiles");
                 string bakPath = Path.Combine(txtPath.Text, "数据备份" + DateTime.Now.ToString("yyyyMMddHHmmss"));
                 Directory.CreateDirectory(Path.Combine(bakPath, "Data"));

@@ -7,7 +7,7 @@ using ImpedanceBusiness;
 namespace Impedance
 {
     /// <summary>
-    /// 医院信息：保存在数据库中，读出后放入ModulePublic.infoHospital，[0]为医院名称(ModulePublic.HospitalName)
+    /// 医院信息：保存在数据库中，读出后依HOSPITAL表的列顺序放入ModulePublic.infoHospital，[1]为医院名称(ModulePublic.HospitalName)
     /// </summary>
     public class hospitalForm : XtraForm
     {
@@ -28,12 +28,12 @@ namespace Impedance
                 ModulePublic.infoHospital[i] = info[i];
                 txtInfo[i].Text = info[i];
             }
-            ModulePublic.HospitalName = info[0];
+            ModulePublic.HospitalName = info[1];
         }
 
         private void btnSave_Click(object sender, EventArgs e)
         {
-            if (string.IsNullOrEmpty(txtInfo[0].Text))
+            if (string.IsNullOrEmpty(txtInfo[1].Text))
             {
                 CommonHelper.ShowMessage("请输入医院名称！", "信息提示");
                 return;
@@ -46,7 +46,7 @@ namespace Impedance
             if (hospitalBusiness.SaveHospital(info) > 0)
             {
                 info.CopyTo(ModulePublic.infoHospital, 0);
-                ModulePublic.HospitalName = info[0];
+                ModulePublic.HospitalName = info[1];
                 CommonHelper.ShowMessage("医院信息保存成功！", "信息提示");
             }
         }
@@ -59,7 +59,7 @@ namespace Impedance
         private void InitializeComponent()
         {
             this.SuspendLayout();
-            string[] titles = { "医院名称", "科室", "地址", "联系电话", "邮政编码", "传真", "电子邮箱", "备注" };
+            string[] titles = { "医院编号", "医院名称", "科室", "地址", "电话", "邮编", "联系人", "备注" };
             for (int i = 0; i < txtInfo.Length; i++)
             {
                 Label label = new Label();

@@ -43,7 +43,7 @@ namespace Impedance
             txtHospitalNo.Text = dr["住院号"].ToString();
             txtDiagnosis.Text = dr["临床诊断"].ToString();
             txtMedication.Text = dr["用药情况"].ToString();
-            txtPatientID.Text = dr["患者ID"].ToString();
+            txtPatientID.Text = dr["ID"].ToString();
             txtRemark.Text = dr["备注"].ToString();
             chkChildren.Checked = dr["婴幼儿"].ToString() == "True" || dr["婴幼儿"].ToString() == "1";
         }

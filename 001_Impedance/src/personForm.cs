@@ -25,7 +25,7 @@ namespace Impedance
 
         private void LoadPerson()
         {
-            gridPerson.DataSource = personBusiness.GetPersonTable();
+            gridPerson.DataSource = personBusiness.GetAllPerson();
         }
 
         private void personForm_Load(object sender, EventArgs e)
