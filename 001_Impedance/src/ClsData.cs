@@ -2176,6 +2176,14 @@ namespace Impedance
                     }
                 }
                 _allDiskInfo = sDisk;
+                // 没有卷标为ph阻抗的盘符时，取App.config中Card_folder设置的存储卡目录
+                string sCard = System.Configuration.ConfigurationManager.AppSettings["Card_folder"];
+                if (!bExist && !string.IsNullOrEmpty(sCard) && Directory.Exists(sCard))
+                {
+                    _filepath = sCard.TrimEnd('\\', '/') + Path.DirectorySeparatorChar;
+                    _allDiskInfo = sDisk + "\r" + _filepath + "ph阻抗";
+                    bExist = true;
+                }
                 if (!bExist)
                 {
                     _allDiskInfo = "未发现pH阻抗盘符，请连接设备";

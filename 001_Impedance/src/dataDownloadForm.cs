@@ -225,10 +225,10 @@ namespace Impedance
                 // tmDown_Tick relies on that to parse it as configuration.
                 foreach (string s in from t in files orderby t select t)
                 {
-                    string[] strArr = s.Split('\\');
+                    string fileName = Path.GetFileName(s);
                     string localFilePath = Application.StartupPath + "\\Datafile\\";
-                    System.IO.File.Copy(s, localFilePath + strArr[strArr.Length - 1]);
-                    file_path[file_down_index] = localFilePath + strArr[strArr.Length - 1];
+                    System.IO.File.Copy(s, localFilePath + fileName);
+                    file_path[file_down_index] = localFilePath + fileName;
                     file_down[file_down_index] = true;
                     file_down_index++;
                 }
@@ -239,12 +239,12 @@ namespace Impedance
                 // appended to the series.
                 foreach (string s in from t in files orderby t select t)
                 {
-                    string[] strArr = s.Split('\\');
+                    string fileName = Path.GetFileName(s);
                     string localFilePath = Application.StartupPath + "\\Datafile\\";
                     // File.Copy without overwrite throws if the name already exists, which is why
                     // the Datafile folder is emptied before the thread starts.
-                    System.IO.File.Copy(s, localFilePath + strArr[strArr.Length - 1]);
-                    file_path[file_down_index] = localFilePath + strArr[strArr.Length - 1];
+                    System.IO.File.Copy(s, localFilePath + fileName);
+                    file_path[file_down_index] = localFilePath + fileName;
                     file_down[file_down_index] = true;
                     file_down_index++;
                 }
@@ -552,7 +552,7 @@ namespace Impedance
             string strDate = DateTime.Now.ToShortDateString();
 
             Stream writeFilestream = null;
-            bool bflag = clsData.MedkineticWrite_DataV14(strDate, currentPath, "download", writeFilestream);
+            bool bflag = clsData.SolmenoWrite_DataV14(strDate, currentPath, "download", writeFilestream);
             if (bflag)
             {
                 //成功时候的操作
