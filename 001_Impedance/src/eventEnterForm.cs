@@ -146,7 +146,7 @@ namespace Impedance
 							eventLogList.Add(eventLogEntity);
 						}
 						break;
-					case "MedKinetic Inc":
+					case "SolmeNo Inc":
 						LabID.Text = ModulePublic.PatientID;
 						LabName.Text = ModulePublic.PatientName;
 						LabGender.Text = ModulePublic.Gender;
@@ -389,7 +389,7 @@ namespace Impedance
 
 				int i;
 
-				if (szDataV == "MedKinetic Inc") {
+				if (szDataV == "SolmeNo Inc") {
 					bool judge = false;//判断是否在选定范围内
 					DateTime startime = clsData.StampToDateTime(ModulePublic.data_time[0]);
 					//增加对日期的判断
@@ -593,7 +593,7 @@ namespace Impedance
 				List<Model.EventLogEntity> eventLogEntityModels = this.RefreshLog().ToArray().ToList();
 
 				List<string> list;
-				if (szDataV == "MedKinetic Inc") {
+				if (szDataV == "SolmeNo Inc") {
 					long lPosNext = 0;
 					for (int ii = 0; ii <= gridView2.RowCount - 1; ii++)
 					{

@@ -543,9 +543,8 @@ namespace Impedance
             Excel.Worksheet worksheet = null;
             try
             {
-                // Starts Excel through COM by its class ID, so export requires Excel installed on
-                // the machine.
-                excel = (Microsoft.Office.Interop.Excel.Application)Activator.CreateInstance(Type.GetTypeFromCLSID(Guid.Parse("00024500-0000-0000-C000-000000000046")));
+                // Starts Excel through its automation library's Application class.
+                excel = new Excel.Application();
                 excel.Visible = false;
                 workbook = excel.Workbooks.Add(Type.Missing);
                 worksheet = (Excel.Worksheet)(workbook.Sheets[1]);
@@ -587,7 +586,7 @@ namespace Impedance
                 {
                     // A second, visible Excel instance reopens the saved file for the user;
                     // failure here only shows the error text, since the file is already saved.
-                    excel = (Microsoft.Office.Interop.Excel.Application)Activator.CreateInstance(Type.GetTypeFromCLSID(Guid.Parse("00024500-0000-0000-C000-000000000046")));
+                    excel = new Excel.Application();
                     excel.Visible = true;
                     workbook = excel.Workbooks.Open(System.Windows.Forms.Application.StartupPath + "\\原始信号数据.xls", Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing);
                     worksheet = (Excel.Worksheet)(workbook.Sheets[1]);

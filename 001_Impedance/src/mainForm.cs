@@ -804,11 +804,14 @@ namespace Impedance
                            
                             // The recording must load successfully before the event entry form
                             // opens. On failure the data is marked as not open.
-                            if (clsData.SolmenoRead_DataV14(strPath)) //加载数据
+                            if (clsData.SolmenoRead_DataV14(strPath) && clsData.InsertDataphmFile(ModulePublic.pH_fz, ModulePublic.Impedance_fz)) //加载数据
                             {
                                
                                 eventEnterForm frm = new eventEnterForm();
                                 frm.ShowDialog();
+                                // 事件保存后写回数据文件
+                                if (frm.save_success)
+                                    clsData.SolmenoWrite_DataV14(ModulePublic.CurrentlyFileOptionTime, "", "SaveAs", File.Open(strPath, FileMode.OpenOrCreate));
                             }
                             else
                             {

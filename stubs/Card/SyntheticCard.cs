@@ -138,7 +138,8 @@ namespace Card
             double minutes = args.Length > 1 ? double.Parse(args[1], System.Globalization.CultureInfo.InvariantCulture) : 5;
             int nPh = args.Length > 2 ? int.Parse(args[2]) : 2;
             int nIm = args.Length > 3 ? int.Parse(args[3]) : 6;
-            var start = DateTime.Now.Date.AddHours(DateTime.Now.Hour - 1);
+            DateTime now = DateTime.Now;
+            var start = new DateTime(now.Year, now.Month, now.Day, now.Hour, now.Minute, 0).AddMinutes(-Math.Ceiling(minutes));
             Write(args[0], minutes, nPh, nIm, start);
             Console.WriteLine("card written to " + Path.GetFullPath(args[0]));
             return 0;
