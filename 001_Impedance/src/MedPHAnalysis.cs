@@ -3135,6 +3135,60 @@ namespace Impedance
             }
             return false;
         }
+
+        /// <summary>
+        /// 反流结果与正常值（酸、弱酸和非酸）：行为酸/弱酸/非酸反流，
+        /// 列为直立位次数、卧位次数、总次数、正常值、结果
+        /// </summary>
+        public void RefluxResultNormalValue1()
+        {
+            int[,] iCount = CountRefluxByPosition(true);
+            if (iCount == null) return;
+            int[] iNormal = { 50, 33, 15 };
+            for (int i = 0; i < 3; i++)
+            {
+                for (int j = 0; j < 3; j++)
+                    ModulePublic.szRefluxResultNormalValue1[i, j] = iCount[i, j].ToString();
+                ModulePublic.szRefluxResultNormalValue1[i, 3] = "≤" + iNormal[i].ToString();
+                ModulePublic.szRefluxResultNormalValue1[i, 4] = iCount[i, 2] > iNormal[i] ? "异常" : "正常";
+            }
+        }
+
+        /// <summary>
+        /// 反流结果（液体、混合和气体）：行为液体/混合/气体反流，列为直立位次数、卧位次数、总次数
+        /// </summary>
+        public void RefluxResultNormalValue2()
+        {
+            int[,] iCount = CountRefluxByPosition(false);
+            if (iCount == null) return;
+            for (int i = 0; i < 3; i++)
+                for (int j = 0; j < 3; j++)
+                    ModulePublic.szRefluxResultNormalValue2[i, j] = iCount[i, j].ToString();
+        }
+
+        /// <summary>按酸性（bAcid）或反流性质分类统计直立位/卧位/总的阻抗反流次数</summary>
+        private int[,] CountRefluxByPosition(bool bAcid)
+        {
+            if (ModulePublic.sumImpedanceReflux == null) return null;
+            List<long> lstart = new List<long>();
+            List<long> lend = new List<long>();
+            GetSleepTime(ModulePublic.Event_array, ref lstart, ref lend);
+            int[,] iCount = new int[3, 3];
+            foreach (ModulePublic.ImpedanceReflux reflux in ModulePublic.sumImpedanceReflux)
+            {
+                // 行：酸性 1/2/3 → 0/1/2；性质 液体1/混合3/气体2 → 0/1/2（同 szImpedanceReflux）
+                int iRow = bAcid ? reflux.iAcidType - 1 : (reflux.iRefluxType == 1 ? 0 : reflux.iRefluxType == 3 ? 1 : reflux.iRefluxType == 2 ? 2 : -1);
+                if (iRow < 0 || iRow > 2) continue;
+                bool bSupine = false;
+                for (int k = 0; k < lstart.Count; k++)
+                {
+                    if (reflux.istart >= lstart[k] * ModulePublic.Impedance_fz && reflux.istart < lend[k] * ModulePublic.Impedance_fz) bSupine = true;
+                }
+                iCount[iRow, bSupine ? 1 : 0]++;
+                iCount[iRow, 2]++;
+            }
+            return iCount;
+        }
         #endregion
         #region 诊断报告解读
         /// <summary>
