@@ -38,7 +38,7 @@ namespace Impedance
             // Runs on a worker thread started by btnAnalyse_ItemClick. Progress goes into
             // clsCloud.progressBarAnalysisValue in fixed steps: 10+10+30+10 when the baseline is
             // computed here, then 5+5+10+10+10. Any exception is caught below and shown as a
-            // message, so a failed step leaves the progress value at the last reached step.
+            // message, after the progress value is set to 1000 so the progress window closes.
             try
             {
                 // Clears the previous result text and progress before a new run, so a failed run
@@ -144,8 +144,9 @@ namespace Impedance
             }
             catch (System.Exception ex)
             {
-                // Any failure ends the worker with a message. The progress value is not forced to
-                // 1000 here.
+                // Any failure ends the worker with a message. The progress value is forced to
+                // 1000 first, so the progress window closes and the message is not hidden behind it.
+                clsCloud.progressBarAnalysisValue = 1000;
                 ShowMessage("自动分析错误，错误原因：" + ex.Message.ToString(), "信息提示");
             }
         }

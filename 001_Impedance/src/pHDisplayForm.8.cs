@@ -609,11 +609,10 @@ namespace Impedance
 					}
 
 					if (addFlag) {
-						// A new array starts with one element, and the Resize below adds another.
-						// The stored event therefore goes in slot 1, and slot 0 holds a default
-						// entry.
+						// A new array starts empty, and the Resize below adds the slot the event
+						// goes in, so no nameless default entry stands before it.
 						if (ModulePublic.Event_array == null) {
-							ModulePublic.Event_array = new ModulePublic.EventArray[1];
+							ModulePublic.Event_array = new ModulePublic.EventArray[0];
 						}
 						Array.Resize(ref ModulePublic.Event_array, ModulePublic.Event_array.Length + 1);
 						ModulePublic.Event_array[ModulePublic.Event_array.Length - 1] = eventArray;
