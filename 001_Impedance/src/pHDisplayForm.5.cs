@@ -543,8 +543,8 @@ namespace Impedance
 
         private void PictureWave_MouseClick(object sender, MouseEventArgs e)
         {
-            shuBiao_x = MousePosition.X;
-            shuBiao_y = MousePosition.Y;
+            shuBiao_x = e.X;
+            shuBiao_y = e.Y;
             ModulePublic.insertEnsure = false;
 
             //添加咽部标志
@@ -580,7 +580,7 @@ namespace Impedance
 
                     // Clicking inside a PSPW toggles its selection, and every PSPW not under the
                     // click is deselected, so at most one stays selected.
-                    if (x < MousePosition.X && y > MousePosition.X)
+                    if (x < shuBiao_x && y > shuBiao_x)
                     {
                         ModulePublic.sumImpedancePSPW[i].bSelected = !(ModulePublic.sumImpedancePSPW[i].bSelected);
                     }

@@ -638,10 +638,9 @@ namespace Impedance
                                 long ix = 100 + Convert.ToInt32((lPSPW_right - ModulePublic.r_dataStart) / fStep);
                                 long ix1 = 100 + Convert.ToInt32((lPSPW_rigth1 - ModulePublic.r_dataStart) / fStep);
 
-                                // Screen-coordinate Control.MousePosition is compared with
-                                // control-relative pixels, within ±2 px. During a drag the edge
-                                // chosen earlier stays latched.
-                                if ((ix - 2 < Control.MousePosition.X && ix + 2 > Control.MousePosition.X) || (bpspwdown == true && bpspwpositionLeft == true))
+                                // The pointer's x in the picture is compared with the edges,
+                                // within ±2 px. During a drag the edge chosen earlier stays latched.
+                                if ((ix - 2 < e.X && ix + 2 > e.X) || (bpspwdown == true && bpspwpositionLeft == true))
                                 {
                                     ipspwposition = k;
                                     bpspwpositionLeft = true;
@@ -651,7 +650,7 @@ namespace Impedance
                                 {
                                     bpspwpositionLeft = false;
                                 }
-                                if ((ix1 - 2 < Control.MousePosition.X && ix1 + 2 > Control.MousePosition.X) || (bpspwdown == true && bpspwpositionRight == true))
+                                if ((ix1 - 2 < e.X && ix1 + 2 > e.X) || (bpspwdown == true && bpspwpositionRight == true))
                                 {
                                     ipspwposition = k;
                                     bpspwpositionRight = true;

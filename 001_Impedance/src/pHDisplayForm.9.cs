@@ -716,7 +716,7 @@ namespace Impedance
             bool bHas = false;
             bool bRefluxHas = false;
             double iDataMove = ((double)fdisplayDatalength / (double)disp_width);
-            double iNo = (Cursor.Position.X - 100) * iDataMove + ModulePublic.r_dataStart;//当前鼠标位置值
+            double iNo = (select_x - 100) * iDataMove + ModulePublic.r_dataStart;//右键点击位置值
             if (ModulePublic.sumImpedancePSPW != null)
             {
                 for (int i = 0; i < ModulePublic.sumImpedancePSPW.Length; i++)
