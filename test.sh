@@ -14,7 +14,7 @@ xvfb-run -a mono "$runner" $dlls -noshadow -parallel none 2>&1 | tee "$out"
 status=${PIPESTATUS[0]}
 total=$(grep -oP 'Total: *\K[0-9]+' "$out" | awk '{s+=$1} END {print s+0}')
 failed=$(grep -oP 'Failed: *\K[0-9]+' "$out" | awk '{s+=$1} END {print s+0}')
-errors=$(grep -oP 'Errors: *\K[0-9]+' "$out" | tail -1)
+errors=$(grep -oP 'Errors: *\K[0-9]+' "$out" | awk '{s+=$1} END {print s+0}')
 skipped=$(grep -oP 'Skipped: *\K[0-9]+' "$out" | awk '{s+=$1} END {print s+0}')
 failed=$((failed + ${errors:-0}))
 echo "$((total - failed - skipped)) passed, $failed failed"
