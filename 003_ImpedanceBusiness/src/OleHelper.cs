@@ -28,11 +28,9 @@ namespace EvtatroDataAccess
             DbConnection conn = Jet.JetEngine.Open(connectionString);
             if (create)
             {
-                foreach (string sql in File.ReadAllText(SchemaFile, Encoding.UTF8).Split(';'))
-                {
-                    if (sql.Replace("\r", "").Split('\n').Any(line => line.Trim().Length > 0 && !line.Trim().StartsWith("--")))
-                        Jet.JetEngine.Execute(conn, sql, null);
-                }
+                string[] lines = File.ReadAllLines(SchemaFile, Encoding.UTF8).Where(line => !line.Trim().StartsWith("--")).ToArray();
+                foreach (string sql in string.Join("\n", lines).Split(';').Where(sql => sql.Trim().Length > 0))
+                    Jet.JetEngine.Execute(conn, sql, null);
             }
             return conn;
         }
