@@ -272,7 +272,7 @@ namespace Impedance
         private void GetPerson()
         {
             //医生
-            OleDbDataReader reader = personBusiness.GetPerson("医师");
+            System.Data.Common.DbDataReader reader = personBusiness.GetPerson("医师");
             if (reader != null)
             {
                 if (reader.HasRows)
@@ -287,7 +287,7 @@ namespace Impedance
                 reader.Close();
             }
             //操作者
-            OleDbDataReader reader1 = personBusiness.GetPerson("操作者");
+            System.Data.Common.DbDataReader reader1 = personBusiness.GetPerson("操作者");
             if (reader1 != null)
             {
                 if (reader1.HasRows)
@@ -455,8 +455,8 @@ namespace Impedance
         private void bdnPatient_ItemClicked(object sender, ToolStripItemClickedEventArgs e)
         {
             // The buttons are told apart by their display text, so these strings must match the
-            // navigator item captions exactly. Every branch checks the bounds before calling
-            // LoadData, which reloads the same filtered query.
+            // navigator item captions exactly. Every branch checks the bounds, then puts the new
+            // page into the page box, which LoadData reads, and reloads the same filtered query.
             if (e.ClickedItem.Text == "上一页")
             {
                
@@ -466,7 +466,7 @@ namespace Impedance
                 }
                 else
                 {
-                    iPageCurrent = iPageCurrent - 1;
+                    bindingNavigatorPositionItem.Text = (iPageCurrent - 1).ToString();
                     LoadData();
                 }
             }
@@ -479,7 +479,7 @@ namespace Impedance
                 }
                 else
                 {
-                    iPageCurrent = iPageCurrent + 1;
+                    bindingNavigatorPositionItem.Text = (iPageCurrent + 1).ToString();
                     LoadData();
                 }
             }
@@ -493,7 +493,7 @@ namespace Impedance
                 }
                 else
                 {
-                    iPageCurrent = 1;
+                    bindingNavigatorPositionItem.Text = "1";
                     LoadData();
                 }
             }
@@ -506,7 +506,7 @@ namespace Impedance
                 }
                 else
                 {
-                    iPageCurrent = iPages;
+                    bindingNavigatorPositionItem.Text = iPages.ToString();
                     LoadData();
                 }
             }
@@ -804,11 +804,14 @@ namespace Impedance
                            
                             // The recording must load successfully before the event entry form
                             // opens. On failure the data is marked as not open.
-                            if (clsData.SolmenoRead_DataV14(strPath)) //加载数据
+                            if (clsData.SolmenoRead_DataV14(strPath) && clsData.InsertDataphmFile(ModulePublic.pH_fz, ModulePublic.Impedance_fz)) //加载数据
                             {
                                
                                 eventEnterForm frm = new eventEnterForm();
                                 frm.ShowDialog();
+                                // 事件保存后写回数据文件
+                                if (frm.save_success)
+                                    clsData.SolmenoWrite_DataV14(ModulePublic.CurrentlyFileOptionTime, "", "SaveAs", File.Open(strPath, FileMode.OpenOrCreate));
                             }
                             else
                             {

@@ -17,9 +17,7 @@ using System.Web.Mail;
 using ImpedanceBusiness;
 using DevExpress.XtraEditors.Repository;
 using Model;
-using DevExpress.XtraGrid.Localization;
 using PH_Report;
-using Model.ModelPH;
 using DevExpress.XtraGrid.Views.Grid;
 using DevExpress.XtraGrid.Columns;
 
@@ -38,7 +36,7 @@ namespace Impedance
             // Runs on a worker thread started by btnAnalyse_ItemClick. Progress goes into
             // clsCloud.progressBarAnalysisValue in fixed steps: 10+10+30+10 when the baseline is
             // computed here, then 5+5+10+10+10. Any exception is caught below and shown as a
-            // message, so a failed step leaves the progress value at the last reached step.
+            // message, after the progress value is set to 1000 so the progress window closes.
             try
             {
                 // Clears the previous result text and progress before a new run, so a failed run
@@ -144,8 +142,9 @@ namespace Impedance
             }
             catch (System.Exception ex)
             {
-                // Any failure ends the worker with a message. The progress value is not forced to
-                // 1000 here.
+                // Any failure ends the worker with a message. The progress value is forced to
+                // 1000 first, so the progress window closes and the message is not hidden behind it.
+                clsCloud.progressBarAnalysisValue = 1000;
                 ShowMessage("自动分析错误，错误原因：" + ex.Message.ToString(), "信息提示");
             }
         }
@@ -542,8 +541,8 @@ namespace Impedance
 
         private void PictureWave_MouseClick(object sender, MouseEventArgs e)
         {
-            shuBiao_x = MousePosition.X;
-            shuBiao_y = MousePosition.Y;
+            shuBiao_x = e.X;
+            shuBiao_y = e.Y;
             ModulePublic.insertEnsure = false;
 
             //添加咽部标志
@@ -579,7 +578,7 @@ namespace Impedance
 
                     // Clicking inside a PSPW toggles its selection, and every PSPW not under the
                     // click is deselected, so at most one stays selected.
-                    if (x < MousePosition.X && y > MousePosition.X)
+                    if (x < shuBiao_x && y > shuBiao_x)
                     {
                         ModulePublic.sumImpedancePSPW[i].bSelected = !(ModulePublic.sumImpedancePSPW[i].bSelected);
                     }
@@ -1112,8 +1111,8 @@ namespace Impedance
                         mySR.WriteLine("");
 
                         // Impedance rows are numbered from 60000000 and hold one integer column
-                        // per channel. The loop stops one sample before the end of channel 0.
-                        for (int i = 0; i < ModulePublic.Impedance_data[0].Length - 1; i++)
+                        // per channel.
+                        for (int i = 0; i < ModulePublic.Impedance_data[0].Length; i++)
                         {
                             StrLine = (60000000 + i).ToString();
                             for (int j = 0; j <= ModulePublic.Impedance_channel_number - 1; j++)
