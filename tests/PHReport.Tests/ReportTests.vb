@@ -7,12 +7,23 @@ Imports PH_Report
 ''' 报表部件的各窗口：打印、报表设置、描述和结论、患者字段、酸反流特性、分析结果。
 ''' </summary>
 Public Class ReportTests
+    Implements IDisposable
+
+    Private ReadOnly database As String = Path.Combine(Path.GetTempPath(), "phreport_" & Guid.NewGuid().ToString("N") & ".mdb")
+
+    ' 每个测试一个临时数据库，由发布的建库脚本建立
+    Public Sub New()
+        EvtatroDataAccess.OleHelper.SchemaFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "GI.sql")
+        EvtatroDataAccess.OleHelper.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & database
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        IO.File.Delete(database)
+        IO.File.Delete(Path.Combine(Path.GetTempPath(), "phreport_shot.png"))
+    End Sub
 
     Shared Sub New()
         Dim here As String = AppDomain.CurrentDomain.BaseDirectory
-        EvtatroDataAccess.OleHelper.SchemaFile = Path.Combine(here, "Data", "GI.sql")
-        EvtatroDataAccess.OleHelper.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" &
-            Path.Combine(Path.GetTempPath(), "phreport_" & Guid.NewGuid().ToString("N") & ".mdb")
         ' 报表设置和模板按程序的做法从 Application.StartupPath 读取（测试时是测试运行器的目录）
         If Path.GetFullPath(here).TrimEnd("/"c) <> Path.GetFullPath(Application.StartupPath).TrimEnd("/"c) Then
             Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Report"))
