@@ -786,7 +786,8 @@ namespace Impedance
             InitColumn(this.colMedication, "colMedication", "用药情况", 13);
             InitColumn(this.colRegistrationDate, "colRegistrationDate", "登记日期", 14);
             InitColumn(this.colRemark, "colRemark", "备注", 15);
-            InitColumn(this.colPatientID, "colPatientID", "患者ID", -1);
+            InitColumn(this.colPatientID, "colPatientID", "ID", -1);
+            this.colPatientID.Caption = "患者ID";
             InitColumn(this.colDepartment, "colDepartment", "科室", -1);
             InitColumn(this.colMedicalNo, "colMedicalNo", "住院号", -1);
             InitColumn(this.colConsultationNo, "colConsultationNo", "门诊号", -1);
@@ -821,6 +822,7 @@ namespace Impedance
             this.gridView2.OptionsView.ShowGroupPanel = false;
             InitColumn(this.gridColumn1, "gridColumn1", "操作编号", 0);
             InitColumn(this.gridColumn2, "gridColumn2", "治疗时间", 1);
+            this.gridColumn2.Width = 140;
             InitColumn(this.gridColumn3, "gridColumn3", "操作类型", 2);
             InitColumn(this.gridColumn4, "gridColumn4", "医生", 3);
             InitColumn(this.gridColumn5, "gridColumn5", "操作者", 4);
@@ -828,6 +830,7 @@ namespace Impedance
             InitColumn(this.gridColumn7, "gridColumn7", "分析", 6);
             InitColumn(this.gridColumn8, "gridColumn8", "打印", 7);
             InitColumn(this.gridColumn9, "gridColumn9", "数据路径", 8);
+            this.gridColumn9.Width = 200;
             InitColumn(this.gridColumn10, "gridColumn10", "病人编号", -1);
             InitColumn(this.gridColumn11, "gridColumn11", "开始时间", -1);
             InitColumn(this.colStudyApplyNo, "colStudyApplyNo", "申请单号", -1);

@@ -120,6 +120,36 @@ namespace DevExpress.XtraGrid
             pd.SetValue(item, value);
             InvalidateRow(e.RowIndex);
         }
+
+        private BindingSource boundSource;
+        private string boundShape;
+
+        protected override void OnDataSourceChanged(EventArgs e)
+        {
+            base.OnDataSourceChanged(e);
+            BindingSource bs = DataSource as BindingSource;
+            if (bs == null || bs == boundSource) return;
+            if (boundSource != null) boundSource.ListChanged -= BoundSourceListChanged;
+            boundSource = bs;
+            boundShape = Shape(bs);
+            bs.ListChanged += BoundSourceListChanged;
+        }
+
+        // Mono's DataGridView ties its columns to the list's fields only when its DataSource is set, so
+        // when the BindingSource gets a list of other fields (a DataTable where there was none) it binds again.
+        private void BoundSourceListChanged(object sender, ListChangedEventArgs e)
+        {
+            string shape = Shape(boundSource);
+            if (e.ListChangedType != ListChangedType.Reset || shape == boundShape) return;
+            boundShape = shape;
+            DataSource = null;
+            DataSource = boundSource;
+        }
+
+        private static string Shape(BindingSource bs)
+        {
+            return string.Join(",", bs.GetItemProperties(null).Cast<PropertyDescriptor>().Select(p => p.Name));
+        }
     }
 }
 
