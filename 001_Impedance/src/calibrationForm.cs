@@ -55,10 +55,9 @@ namespace Impedance
 
         private void btnStart_Click(object sender, EventArgs e)
         {
-            if (!ModulFtd2XX.bLinkDevice)
-            {
-                ModulFtd2XX.bLinkDevice = ModulFtd2XX.Linkdevice_FT245(szDeviceName);
-            }
+            //每次校准重新连接记录仪
+            CloseLink();
+            ModulFtd2XX.bLinkDevice = ModulFtd2XX.Linkdevice_FT245(szDeviceName);
             if (!ModulFtd2XX.bLinkDevice)
             {
                 CommonHelper.ShowMessage("未连接记录仪，请连接记录仪后再校准！", "信息提示");
