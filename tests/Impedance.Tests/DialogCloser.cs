@@ -25,6 +25,9 @@ namespace Impedance.Tests
         /// <summary>Caption of each closed dialog, in order.</summary>
         public List<string> Captions { get; } = new List<string>();
 
+        /// <summary>When set, a file dialog (open or save) gets this file name and is accepted.</summary>
+        public string FileName { get; set; }
+
         public DialogCloser(DialogResult answer = DialogResult.OK)
         {
             Answer = answer;
@@ -37,6 +40,12 @@ namespace Impedance.Tests
             foreach (Form form in Application.OpenForms.OfType<Form>().ToList())
             {
                 if (!form.Modal || !form.Visible || form.IsDisposed) continue;
+                if (FileName != null && form.AcceptButton != null && form.ActiveControl is ComboBox)
+                {
+                    form.ActiveControl.Text = FileName;
+                    form.AcceptButton.PerformClick();
+                    continue;
+                }
                 FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
                 Texts.Add(text != null ? (string)text.GetValue(form) : form.Text);
                 Captions.Add(form.Text);
