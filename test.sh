@@ -7,12 +7,17 @@ PROJECTS="tests/Impedance.Tests/Impedance.Tests.csproj tests/PHReport.Tests/PHRe
 for p in $PROJECTS; do
   dotnet build "$p" -c Release -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
 done
-runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
-dlls="tests/Impedance.Tests/bin/Release/net48/Impedance.Tests.dll tests/PHReport.Tests/bin/Release/net48/PHReport.Tests.dll"
+# The runner is copied next to each suite, so that the program's files the tests read lie in its StartupPath.
+runner=$(dirname "$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)")
 out=$(mktemp)
-xvfb-run -a mono "$runner" $dlls -noshadow -parallel none 2>&1 | tee "$out"
-status=${PIPESTATUS[0]}
-total=$(grep -oP 'Total: *\K[0-9]+' "$out" | awk '{s+=$1} END {print s+0}')
+status=0
+for suite in Impedance.Tests PHReport.Tests; do
+  bin=tests/$suite/bin/Release/net48
+  cp "$runner"/xunit.* "$bin"/
+  xvfb-run -a mono "$bin/xunit.console.exe" "$bin/$suite.dll" -noshadow -parallel none 2>&1 | tee -a "$out"
+  [ "${PIPESTATUS[0]}" -eq 0 ] || status=1
+done
+total=$(grep -v 'GRAND' "$out" | grep -oP 'Total: *\K[0-9]+' | awk '{s+=$1} END {print s+0}')
 failed=$(grep -oP 'Failed: *\K[0-9]+' "$out" | awk '{s+=$1} END {print s+0}')
 errors=$(grep -oP 'Errors: *\K[0-9]+' "$out" | awk '{s+=$1} END {print s+0}')
 skipped=$(grep -oP 'Skipped: *\K[0-9]+' "$out" | awk '{s+=$1} END {print s+0}')
