@@ -186,8 +186,9 @@ namespace DevExpress.XtraBars
             v.Image = image;
             if (link.Kind == StripKind.Toolbar || link.Kind == StripKind.Status)
             {
-                v.ToolTipText = v.Text;
                 bool caption = large || image == null || paintStyle == BarItemPaintStyle.CaptionGlyph || link.Info.PaintStyle == BarItemPaintStyle.CaptionGlyph;
+                v.AutoToolTip = false;
+                v.ToolTipText = caption ? null : v.Text;
                 v.DisplayStyle = image == null ? ToolStripItemDisplayStyle.Text : caption ? ToolStripItemDisplayStyle.ImageAndText : ToolStripItemDisplayStyle.Image;
                 if (large)
                 {

@@ -97,8 +97,22 @@ namespace DevExpress.XtraGrid
         protected override void OnCellMouseDown(DataGridViewCellMouseEventArgs e)
         {
             // A right click focuses the row first, so that the context menu acts on it.
-            if (e.Button == MouseButtons.Right && e.RowIndex >= 0 && e.ColumnIndex >= 0) CurrentCell = this[e.ColumnIndex, e.RowIndex];
+            if (e.Button == MouseButtons.Right && e.RowIndex >= 0 && e.ColumnIndex >= 0) CurrentCell = FocusCell(e.ColumnIndex, e.RowIndex);
             base.OnCellMouseDown(e);
+            if (e.Button == MouseButtons.Left && e.RowIndex >= 0 && e.ColumnIndex >= 0 && CurrentCell != null && CurrentCell.ColumnIndex == e.ColumnIndex)
+                CurrentCell = FocusCell(e.ColumnIndex, e.RowIndex);
+        }
+
+        /// <summary>A click on a column that takes no focus focuses its row in the first column that does.</summary>
+        private DataGridViewCell FocusCell(int column, int row)
+        {
+            GridColumn gc = Columns[column].Tag as GridColumn;
+            if (gc != null && !gc.OptionsColumn.AllowFocus)
+            {
+                DataGridViewColumn focusable = Columns.Cast<DataGridViewColumn>().FirstOrDefault(c => !(c.Tag is GridColumn) || ((GridColumn)c.Tag).OptionsColumn.AllowFocus);
+                if (focusable != null) column = focusable.Index;
+            }
+            return this[column, row];
         }
 
         protected override void OnCellClick(DataGridViewCellEventArgs e)
