@@ -16,6 +16,10 @@ namespace Impedance.Tests
     {
         private readonly Timer timer = new Timer { Interval = 20 };
 
+        // Dialogs being closed: a dialog's FormClosing may show one of its own (an exit question),
+        // so the close runs after the tick, leaving the timer free to answer that one too.
+        private readonly HashSet<Form> closing = new HashSet<Form>();
+
         /// <summary>The result given to each dialog (default OK); may be changed between dialogs.</summary>
         public DialogResult Answer { get; set; }
 
@@ -39,7 +43,7 @@ namespace Impedance.Tests
         {
             foreach (Form form in Application.OpenForms.OfType<Form>().ToList())
             {
-                if (!form.Modal || !form.Visible || form.IsDisposed) continue;
+                if (!form.Modal || !form.Visible || form.IsDisposed || closing.Contains(form)) continue;
                 if (FileName != null && form.AcceptButton != null && form.ActiveControl is ComboBox)
                 {
                     form.ActiveControl.Text = FileName;
@@ -49,7 +53,9 @@ namespace Impedance.Tests
                 FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
                 Texts.Add(text != null ? (string)text.GetValue(form) : form.Text);
                 Captions.Add(form.Text);
-                form.DialogResult = Answer;
+                DialogResult answer = Answer;
+                closing.Add(form);
+                form.BeginInvoke((Action)(() => { if (!form.IsDisposed) form.DialogResult = answer; closing.Remove(form); }));
             }
         }
 
