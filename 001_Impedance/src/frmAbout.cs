@@ -49,7 +49,7 @@ namespace Impedance
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.Name = "frmAbout";
-            this.StartPosition = FormStartPosition.CenterParent;
+            this.StartPosition = FormStartPosition.CenterScreen;
             this.Text = "关于";
             this.ResumeLayout(false);
         }

@@ -99,7 +99,7 @@ namespace Impedance
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.Name = "frmDataBak";
-            this.StartPosition = FormStartPosition.CenterParent;
+            this.StartPosition = FormStartPosition.CenterScreen;
             this.Text = "数据备份";
             this.ResumeLayout(false);
         }

@@ -90,7 +90,7 @@ namespace Impedance
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.Name = "hospitalForm";
-            this.StartPosition = FormStartPosition.CenterParent;
+            this.StartPosition = FormStartPosition.CenterScreen;
             this.Text = "医院信息";
             this.Load += new EventHandler(this.hospitalForm_Load);
             this.ResumeLayout(false);

@@ -228,7 +228,7 @@ namespace Impedance
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.Name = "patientForm";
-            this.StartPosition = FormStartPosition.CenterParent;
+            this.StartPosition = FormStartPosition.CenterScreen;
             this.Text = "患者信息";
             this.Load += new EventHandler(this.patientForm_Load);
             this.ResumeLayout(false);

@@ -170,7 +170,7 @@ namespace Impedance
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.Name = "personForm";
-            this.StartPosition = FormStartPosition.CenterParent;
+            this.StartPosition = FormStartPosition.CenterScreen;
             this.Text = "医师/操作者";
             this.Load += new EventHandler(this.personForm_Load);
             this.ResumeLayout(false);

@@ -109,7 +109,7 @@ namespace Impedance.Forms
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.Name = "changePasswordForm";
-            this.StartPosition = FormStartPosition.CenterParent;
+            this.StartPosition = FormStartPosition.CenterScreen;
             this.Text = "修改密码";
             this.ResumeLayout(false);
         }

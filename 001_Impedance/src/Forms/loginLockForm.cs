@@ -17,6 +17,7 @@ namespace Impedance.Forms
         private SimpleButton btnExit;
         private UserBusiness userBusiness = new UserBusiness();
         public bool bLoginOK = false;
+        private bool bExit = false;
 
         public loginLockForm()
         {
@@ -43,15 +44,22 @@ namespace Impedance.Forms
             }
         }
 
+        // 关闭锁定界面后关闭主界面（锁定时不再询问），程序结束
         private void btnExit_Click(object sender, EventArgs e)
         {
-            Application.Exit();
+            foreach (Form frm in Application.OpenForms)
+            {
+                if (frm is mainForm)
+                    frm.BeginInvoke(new MethodInvoker(frm.Close));
+            }
+            bExit = true;
+            this.Close();
         }
 
         // 未解锁不能关闭锁定界面
         private void loginLockForm_FormClosing(object sender, FormClosingEventArgs e)
         {
-            if (!bLoginOK && e.CloseReason == CloseReason.UserClosing)
+            if (!bLoginOK && !bExit && e.CloseReason == CloseReason.UserClosing)
             {
                 e.Cancel = true;
             }
