@@ -1,7 +1,5 @@
 using DevExpress.XtraEditors;
 using Newtonsoft.Json;
-using PH_Report_DLL;
-using PH_Report_DLL.PythonReport;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -13,7 +11,6 @@ using System.Media;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using static System.Collections.Specialized.BitVector32;
-using differenceFiles;
 using System.Web.UI.WebControls;
 
 namespace Impedance
