@@ -48,7 +48,7 @@ namespace Impedance.Forms
         private void LoadData()
         {
             PatientBusiness business = new PatientBusiness();
-            Page page = business.GetPatientByKey(edtCode.Text.Trim(), edtName.Text.Trim(), "", "1900-01-01", DateTime.Now.ToString("yyyy-MM-dd"), 1, 1000);
+            Page page = business.GetPatientByKey(edtCode.Text.Trim(), edtName.Text.Trim(), "", "", "", 1, 1000);
             DataTable dt = page?.data;
             if (dt != null)
             {
@@ -69,23 +69,29 @@ namespace Impedance.Forms
 
         private void btnOK_Click(object sender, EventArgs e)
         {
-            if (dgvPatient.CurrentRow == null || !(dgvPatient.CurrentRow.DataBoundItem is DataRowView row))
+            if (dgvPatient.CurrentRow == null)
             {
                 CommonHelper.ShowMessage("请选择病人！", "信息提示");
                 return;
             }
-            szpatientID = row["病人编号"].ToString();
-            szpatientName = row["病人名称"].ToString();
             DialogResult = DialogResult.OK;
-            Close();
         }
 
         private void btnCancel_Click(object sender, EventArgs e)
         {
-            szpatientID = "";
-            szpatientName = "";
             DialogResult = DialogResult.Cancel;
-            Close();
+        }
+
+        /// <summary>
+        /// 确认关闭时取当前选中的病人，取消时为空
+        /// </summary>
+        private void PatientCheckForm_FormClosing(object sender, FormClosingEventArgs e)
+        {
+            if (DialogResult != DialogResult.Cancel && dgvPatient.CurrentRow?.DataBoundItem is DataRowView row)
+            {
+                szpatientID = row["病人编号"].ToString();
+                szpatientName = row["病人名称"].ToString();
+            }
         }
 
         private void InitializeComponent()
@@ -155,6 +161,7 @@ namespace Impedance.Forms
             this.StartPosition = FormStartPosition.CenterParent;
             this.Text = "选择病人";
             this.Load += new EventHandler(this.PatientCheckForm_Load);
+            this.FormClosing += new FormClosingEventHandler(this.PatientCheckForm_FormClosing);
             ((System.ComponentModel.ISupportInitialize)(this.dgvPatient)).EndInit();
             this.ResumeLayout(false);
             this.PerformLayout();

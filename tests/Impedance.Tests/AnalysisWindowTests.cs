@@ -1,0 +1,166 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using ImpedanceBusiness;
+using Model;
+using Xunit;
+
+namespace Impedance.Tests
+{
+    public class AnalysisWindowTests : IDisposable
+    {
+        const int Seconds = 900;
+        readonly string dir = Path.Combine(Path.GetTempPath(), "aw" + Guid.NewGuid().ToString("N"));
+
+        public AnalysisWindowTests() { Directory.CreateDirectory(dir); }
+        public void Dispose() { try { Directory.Delete(dir, true); } catch (IOException) { } }
+
+        static object Call(object o, string name, params object[] args) =>
+            o.GetType().GetMethods(BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public)
+                .First(m => m.Name == name && m.GetParameters().Length == args.Length).Invoke(o, args);
+
+        static object Field(object o, string name) =>
+            o.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(o);
+
+        // Seconds of pH 7 with an acid span at 300-360 s and a heartburn event at 120 s, written by the
+        // program's own writer for patient code/name.
+        static void WriteRecording(string path, string code = "P01", string name = "王1")
+        {
+            var cls = new ClsData();
+            cls.ClearDataBuffer();
+            cls.NewCatheter();
+            ModulePublic.MedPICatheter.sCatheterType = "MS-p1-I8-01";
+            ModulePublic.pH_fz = 1;
+            ModulePublic.Impedance_fz = 50;
+            int n = Seconds * 50;
+            ModulePublic.Impedance_data_length = n;
+            ModulePublic.pH_data_length = n;
+            ModulePublic.Impedance_data = Enumerable.Range(0, 6).Select(c => Enumerable.Range(0, n).Select(i => 2000f + 100 * c + i % 50).ToArray()).ToArray();
+            ModulePublic.pH_data = new[] { Enumerable.Range(0, n).Select(i => i / 50 >= 300 && i / 50 < 360 ? 2.5f : 7f).ToArray() };
+            ModulePublic.pH_voltage = new[] { Enumerable.Repeat(1000f, n).ToArray() };
+            ModulePublic.data_time = Enumerable.Range(0, Seconds).Select(s => 1700000000L + s).ToArray();
+            ModulePublic.Event_array = new[] { new ModulePublic.EventArray { index = 120, event_id = 1006, sEventName = "烧心", sDaytime = "08:15:20", iday = 15, bflag = true } };
+            ModulePublic.current_patient = new ModulePublic.Patient { ID = code, PatientName = name, Gender = "男", Age = 40, p_Birthday = "", p_symptom = "" };
+            ModulePublic.bCalBaseLine = false;
+            Assert.True(cls.SolmenoWrite_DataV14("", "", "SaveAs", File.Create(path)));
+        }
+
+        // The main window's File>Open path: read, stretch, then the window loads what was read.
+        static pHDisplayForm Open(string path)
+        {
+            var cls = new ClsData();
+            Assert.True(cls.SolmenoRead_DataV14(path));
+            Assert.True(cls.InsertDataphmFile(ModulePublic.pH_fz, ModulePublic.Impedance_fz));
+            ModulePublic.Open_datapath = path;
+            var frm = new pHDisplayForm { isOpenFile = true };
+            Call(frm, "pHDisplayForm_Load", frm, EventArgs.Empty);
+            return frm;
+        }
+
+        [Fact]
+        public void RecordingOpensWithItsLengthChannelsAndEvents()
+        {
+            string path = Path.Combine(dir, "rec.phm");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            {
+                Assert.Equal(Seconds * 50, ModulePublic.pH_data[0].Length);
+                Assert.Equal(Seconds * 50, ModulePublic.Impedance_data_length);
+                Assert.Equal(7, ModulePublic.RunChannels);
+                Assert.Equal(1006, ModulePublic.Event_array.Single().event_id);
+                Assert.Equal(2.5f, ModulePublic.pH_data[0][330 * 50]);
+            }
+        }
+
+        [Fact]
+        public void ZoomAndScrollChangeTheShownRange()
+        {
+            string path = Path.Combine(dir, "rec.phm");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            {
+                long shown = (long)Field(frm, "fdisplayDatalength");
+                Call(frm, "ChangeDisplayZoom", "ZoomIn");
+                Assert.True((long)Field(frm, "fdisplayDatalength") < shown);
+                int start = ModulePublic.r_dataStart;
+                Call(frm, "PictureWave_MouseWheel", frm, new MouseEventArgs(MouseButtons.None, 0, 0, 0, 120));
+                Assert.True(ModulePublic.r_dataStart > start);
+            }
+        }
+
+        [Fact]
+        public void EventInsertedOnTheCurveIsInTheFileAfterSave()
+        {
+            string path = Path.Combine(dir, "rec.phm");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            {
+                Call(frm, "AddDailyNote_Click", new ToolStripMenuItem { Tag = "1500" }, EventArgs.Empty);
+                Call(frm, "AddDailyNoteKeyup", new MouseEventArgs(MouseButtons.Left, 1, 150, 50, 0));
+                Call(frm, "SaveFile");
+            }
+            Assert.True(new ClsData().SolmenoRead_DataV14(path));
+            var cough = ModulePublic.Event_array.Single(ev => ev.event_id == 1500);
+            Assert.True(cough.bflag);
+            Assert.Equal("咳嗽", cough.sEventName);
+        }
+
+        [Fact]
+        public void SaveAsSphThenOpenGivesTheSamePH()
+        {
+            string path = Path.Combine(dir, "rec.phm"), sph = Path.Combine(dir, "rec.sph");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            using (var closer = new DialogCloser { FileName = sph })
+            {
+                float[] pH = (float[])ModulePublic.pH_data[0].Clone();
+                Assert.True(new ClsData().SaveAs_SSIdata(File.Create(sph)));
+                ModulePublic.P_data = null;
+                Call(frm, "btnOpenFile_ItemClick", frm, null);
+                Assert.Empty(closer.Texts);
+                Assert.Equal(pH, ModulePublic.pH_data[0]);
+                Assert.Equal(120 * 50, ModulePublic.Event_array.Single().index);
+                Assert.Contains(sph, ((DevExpress.XtraBars.BarItem)Field(frm, "FilePath")).Caption);
+            }
+        }
+
+        [Fact]
+        public void MovedStudyIsUnderTheNewPatient()
+        {
+            string phfiles = Path.Combine(Application.StartupPath, "phfiles");
+            Directory.CreateDirectory(phfiles);
+            string src = Path.Combine(phfiles, "90001.phm"), moved = Path.Combine(phfiles, "90001王2.phm");
+            WriteRecording(src);
+            try
+            {
+                using (new TempDatabase())
+                using (var closer = new DialogCloser(DialogResult.Yes))
+                using (var main = new mainForm())
+                {
+                    var patients = new PatientBusiness();
+                    patients.AddPatient(new PatientEntity { Code = "P01", Name = "王1", Age = 40 });
+                    patients.AddPatient(new PatientEntity { Code = "P02", Name = "王2", Age = 41 });
+                    new StudyBusiness().AddStudy(new StudyEntity { OperateCode = "90001", PatientCode = "P01", DataPath = "90001.phm", StartTime = "20240105093015" });
+                    main.getLoadData();
+                    var bdsPatient = (BindingSource)Field(main, "bdsPatient");
+                    bdsPatient.Position = bdsPatient.Find("病人编号", "P01");
+
+                    Call(main, "ToolStripMenuItem_MoveTo_Click", main, EventArgs.Empty);
+
+                    Assert.Contains("数据转移成功！", closer.Texts);
+                    var row = new StudyBusiness().GetStudyByPID("P02").Rows.Cast<System.Data.DataRow>().Single();
+                    Assert.Equal("90001王2.phm", row["数据路径"]);
+                    Assert.True(new ClsData().SolmenoRead_DataV14(moved));
+                    Assert.Equal("P02", ModulePublic.current_patient.ID);
+                }
+            }
+            finally
+            {
+                File.Delete(src);
+                File.Delete(moved);
+            }
+        }
+    }
+}
