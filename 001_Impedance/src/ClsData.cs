@@ -2562,7 +2562,7 @@ namespace Impedance
                     w.Write(s);
                     s = "Hz";
                     w.Write(s);
-                    w.Write(ModulePublic.Device_fz);
+                    w.Write(ModulePublic.Impedance_fz);
                     
                     s = "DATA LENGTH";
                     w.Write(s);

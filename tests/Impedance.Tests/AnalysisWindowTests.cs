@@ -14,8 +14,16 @@ namespace Impedance.Tests
         const int Seconds = 900;
         readonly string dir = Path.Combine(Path.GetTempPath(), "aw" + Guid.NewGuid().ToString("N"));
 
+        readonly DialogCloser closer = new DialogCloser();
+
         public AnalysisWindowTests() { Directory.CreateDirectory(dir); }
-        public void Dispose() { try { Directory.Delete(dir, true); } catch (IOException) { } }
+
+        public void Dispose()
+        {
+            closer.Dispose();
+            new ClsData().ClearDataBuffer();
+            try { Directory.Delete(dir, true); } catch (IOException) { }
+        }
 
         static object Call(object o, string name, params object[] args) =>
             o.GetType().GetMethods(BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public)
@@ -30,6 +38,7 @@ namespace Impedance.Tests
         {
             var cls = new ClsData();
             cls.ClearDataBuffer();
+            ModulePublic.Invalid_data = null;
             cls.NewCatheter();
             ModulePublic.MedPICatheter.sCatheterType = "MS-p1-I8-01";
             ModulePublic.pH_fz = 1;
@@ -113,14 +122,15 @@ namespace Impedance.Tests
             string path = Path.Combine(dir, "rec.phm"), sph = Path.Combine(dir, "rec.sph");
             WriteRecording(path);
             using (var frm = Open(path))
-            using (var closer = new DialogCloser { FileName = sph })
             {
+                closer.FileName = sph;
                 float[] pH = (float[])ModulePublic.pH_data[0].Clone();
                 Assert.True(new ClsData().SaveAs_SSIdata(File.Create(sph)));
                 ModulePublic.P_data = null;
                 Call(frm, "btnOpenFile_ItemClick", frm, null);
                 Assert.Empty(closer.Texts);
                 Assert.Equal(pH, ModulePublic.pH_data[0]);
+                Assert.Equal(50, ModulePublic.Impedance_fz);
                 Assert.Equal(120 * 50, ModulePublic.Event_array.Single().index);
                 Assert.Contains(sph, ((DevExpress.XtraBars.BarItem)Field(frm, "FilePath")).Caption);
             }
@@ -135,8 +145,8 @@ namespace Impedance.Tests
             WriteRecording(src);
             try
             {
+                closer.Answer = DialogResult.Yes;
                 using (new TempDatabase())
-                using (var closer = new DialogCloser(DialogResult.Yes))
                 using (var main = new mainForm())
                 {
                     var patients = new PatientBusiness();
