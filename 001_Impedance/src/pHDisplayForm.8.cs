@@ -35,7 +35,7 @@ namespace Impedance
 			} else {
 				// At the end of the data, playback stops and the button goes back to its play
 				// image.
-				btnRun.Image = Image.FromFile(Application.StartupPath + "\\Images\\播放.JPG");
+				btnRun.Image = Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Images", "播放.JPG"));
 				THScrollBar_Add.Enabled = false;
 			}
 
@@ -370,9 +370,9 @@ namespace Impedance
 		{
 			THScrollBar_Add.Enabled = !THScrollBar_Add.Enabled;
 			if (THScrollBar_Add.Enabled) {
-				btnRun.Image = Image.FromFile(Application.StartupPath + "\\Images\\stop.bmp");
+				btnRun.Image = Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Images", "stop.bmp"));
 			} else {
-				btnRun.Image = Image.FromFile(Application.StartupPath + "\\Images\\播放.JPG");
+				btnRun.Image = Image.FromFile(System.IO.Path.Combine(Application.StartupPath, "Images", "播放.JPG"));
 			}
 		}
 
