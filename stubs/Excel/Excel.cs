@@ -11,7 +11,7 @@ using System.Windows.Forms;
 
 namespace Microsoft.Office.Interop.Excel
 {
-    public enum XlSaveAsAccessMode { xlNoChange = 1, xlShared = 2, xlExclusive = 3 }
+    public enum XlSaveAsAccessMode { xlExclusive = 3 }
 
     public class Application
     {
