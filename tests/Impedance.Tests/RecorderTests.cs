@@ -29,6 +29,11 @@ namespace Impedance.Tests
         {
             SetCardFolder(card);
             ModulePublic.current_patient = new ModulePublic.Patient { ID = "P1", PatientName = "张三", Gender = "男", Age = 40, p_Birthday = "", p_symptom = "" };
+            // The program's defaults, which other files' readers may have changed.
+            ModulePublic.Device_fz = 1;
+            ModulePublic.Impedance_fz = 50;
+            ModulePublic.fImpendanceCorrectionValue = 100;
+            ModulePublic.bDeleteDeviceData = true;
         }
 
         public void Dispose()
