@@ -75,7 +75,8 @@ namespace Impedance.Tests
                 Call(form, "dataDownloadForm_Load", form, EventArgs.Empty);
                 Call(form, "btnDownload_Click", form, EventArgs.Empty);
                 ((Thread)Get(form, "runThread")).Join();
-                while ((int)Get(form, "file_read_index") < (int)Get(form, "file_sum"))
+                // One file is parsed a tick: system.conf, then the .dat files.
+                for (int i = (int)Get(form, "file_sum"); i > 0; i--)
                     Call(form, "tmDown_Tick", form, EventArgs.Empty);
                 DataTable studies = new StudyBusiness().GetStudyByPID("P1");
                 foreach (DataRow row in studies.Rows)
