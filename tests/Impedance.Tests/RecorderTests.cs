@@ -198,15 +198,18 @@ namespace Impedance.Tests
                         started = true;
                         events.BeginInvoke((Action)(() =>
                         {
-                            // The custom event is marked as a cough through the grid's menu, then saved.
-                            var log = (BindingSource)Get(events, "bdsEventLog");
-                            log.Position = log.List.Cast<Model.EventLogEntity>().ToList().FindIndex(x => x.Event_str == "自定义");
-                            Call(events, "tsbChangeLog_Click", Get(events, "smKS"), EventArgs.Empty);
-                            ((TextBox)Get(events, "txtDeep1")).Text = "30";
-                            ((TextBox)Get(events, "txtDeep2")).Text = "35";
-                            Call(events, "btn_Save_Click", events, EventArgs.Empty);
-                            done = events.save_success;
-                            events.Close();
+                            try
+                            {
+                                // The custom event is marked as a cough through the grid's menu, then saved.
+                                var log = (BindingSource)Get(events, "bdsEventLog");
+                                log.Position = log.List.Cast<Model.EventLogEntity>().ToList().FindIndex(x => x.Event_str == "自定义");
+                                Call(events, "tsbChangeLog_Click", Get(events, "smKS"), EventArgs.Empty);
+                                ((TextBox)Get(events, "txtDeep1")).Text = "30";
+                                ((TextBox)Get(events, "txtDeep2")).Text = "35";
+                                Call(events, "btn_Save_Click", events, EventArgs.Empty);
+                                done = events.save_success;
+                            }
+                            finally { events.Close(); }
                         }));
                     }
                 };
