@@ -783,8 +783,8 @@ namespace Impedance
                     mouse_down = false;
                     mousedown_x = 0; mousedown_y = 0;
 
-                    //均值计算
-                    GetMaxMeanMin(ModulePublic.iMeaningStart, ModulePublic.iMeaningEnd);
+                    //均值计算：GetMaxMeanMin takes offsets from the plot's left edge, 100 px into the picture
+                    GetMaxMeanMin(Math.Max(ModulePublic.iMeaningStart - 100, 0), Math.Max(ModulePublic.iMeaningEnd - 100, 0));
 
                     ModulePublic.iMeanRefresh = true;
                 }

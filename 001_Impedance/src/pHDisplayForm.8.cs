@@ -446,8 +446,10 @@ namespace Impedance
 		{
 			string ReportImgFolder = GetReportImageFolder();
 			if (display_bmp != null) {
-				// Each capture overwrites the same file name in the patient folder.
-				display_bmp.Save(ReportImgFolder + "\\image0001.jpg");
+				// Each capture overwrites the same file name in the patient folder. It is written
+				// through a file stream, which maps the path's backslashes as the checks that read it do.
+				using (FileStream fs = File.Create(ReportImgFolder + "\\image0001.jpg"))
+					display_bmp.Save(fs, System.Drawing.Imaging.ImageFormat.Jpeg);
 				ShowMessage("截图成功","信息提示");
 			}
 		}

@@ -84,23 +84,25 @@ namespace Impedance.Tests
             return new ModulePublic.EventArray { index = second, event_id = id, sEventName = name, sDaytime = "", iday = 5, bflag = true };
         }
 
-        /// <summary>Reads the recording the way the main window does and opens the window on it.</summary>
+        /// <summary>Reads the recording the way the main window does (parameters first) and opens the window on it.</summary>
         pHDisplayForm Open(string path)
         {
             var cls = new ClsData();
+            Assert.True(cls.SetAnalyseParameter(true));
             ModulePublic.bCalBaseLine = false;
             Assert.True(cls.SolmenoRead_DataV14(path));
             Assert.True(cls.InsertDataphmFile(ModulePublic.pH_fz, ModulePublic.Impedance_fz));
             ModulePublic.current_patient.studyId = "";
+            if (form != null) { form.Hide(); form.Dispose(); }
             form = new pHDisplayForm();
             form.Show();
             Application.DoEvents();
-            // Settings the code's defaults and the settings form give, with the whole hour valid.
-            ModulePublic.DefineRefluxCircle = 2; ModulePublic.RefluxCircleAlternation = 2;
-            ModulePublic.DefineRegurgitationCircle = 4; ModulePublic.RegurgitationCircleAlternation = 3;
-            ModulePublic.fAcidReflux = 4; ModulePublic.fWeaklyAcidReflux = 7; ModulePublic.fWeaklyAlkaline = 7;
-            ModulePublic.bValidAnalysisAllTimes = false;
             return form;
+        }
+
+        static T Get<T>(object target, string name)
+        {
+            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(target);
         }
 
         static object Call(object target, string name, params object[] args)
@@ -114,6 +116,16 @@ namespace Impedance.Tests
             Call(f, "AnalyseFun");
         }
 
+        static double Num(object target, string name)
+        {
+            return Convert.ToDouble(Get<object>(target, name));
+        }
+
+        static MouseEventArgs At(int x, int y)
+        {
+            return new MouseEventArgs(MouseButtons.Left, 1, x, y, 0);
+        }
+
         [Fact]
         public void AnalysisFindsEpisodesAndFillsReportTables()
         {
@@ -125,6 +137,110 @@ namespace Impedance.Tests
             Assert.Equal("2", ModulePublic.szRefluxResultNormalValue1[1, 2]);
             Assert.Equal("正常", ModulePublic.szRefluxResultNormalValue1[0, 4]);
             Assert.Equal("5", ModulePublic.szRefluxResultNormalValue2[0, 2]);
+        }
+
+        [Fact]
+        public void ChangedSettingChangesNextAnalysis()
+        {
+            string file = Path.Combine(Application.StartupPath, "MedIni", "AnalyseParameter");
+            string saved = File.ReadAllText(file);
+            try
+            {
+                using (var closer = new DialogCloser())
+                using (var set = new frmAnalyseSet())
+                {
+                    set.frmAnalyseSet_Load(null, null);
+                    Get<TextBox>(set, "txtAcidity").Text = "2.0";
+                    set.Bt_OK_Click(null, null);
+                    Assert.Equal("参数设置成功！", closer.Texts.Single());
+                }
+                Analyse(Open(WriteRecording(dir)));
+                // pH 2.5 is no longer below the acid limit: every reflux counts as weakly acid.
+                Assert.Equal("0", ModulePublic.szImpedanceReflux[3, 0]);
+                Assert.Equal("5", ModulePublic.szImpedanceReflux[3, 1]);
+            }
+            finally
+            {
+                File.WriteAllText(file, saved);
+            }
+        }
+
+        [Fact]
+        public void DeletedRefluxMarkIsGoneFromResults()
+        {
+            var f = Open(WriteRecording(dir));
+            Analyse(f);
+            // The distal channel's mark of the second reflux, shown on screen, is clicked and deleted.
+            var mark = ModulePublic.m_ImpedanceReflux[5].First(r => r.istart / Fz == 2300);
+            ModulePublic.r_dataStart = (int)mark.istart - 10 * Fz;
+            Call(f, "WaveDrawPic");
+            double perPixel = Num(f, "fdisplayDatalength") / Num(f, "disp_width");
+            double chan_h = Num(f, "chan_h");
+            Call(f, "PictureWave_MouseClick", f, At(100 + (int)((mark.istart + mark.ilength / 2 - ModulePublic.r_dataStart) / perPixel), (int)(chan_h * 6.5)));
+            using (new DialogCloser(DialogResult.Yes))
+                Call(f, "DeletePicture_Click", null, EventArgs.Empty);
+            Call(f, "WaveDrawPic");
+            Analyse(f);
+            Assert.Equal("4", ModulePublic.szImpedanceReflux[3, 3]);
+            Assert.DoesNotContain(ModulePublic.sumImpedanceReflux, r => r.istart / Fz == 2300);
+        }
+
+        [Fact]
+        public void MeasureOfRangeGivesItsFigures()
+        {
+            var f = Open(WriteRecording(dir));
+            ModulePublic.r_dataStart = 2290 * Fz;
+            Call(f, "WaveDrawPic");
+            Call(f, "btnMean_ItemClick", null, null);
+            var mean = Get<meanForm>(f, "frmMean");
+            Call(f, "PictureWave_MouseDown", f, At(300, 50));
+            Call(f, "PictureWave_MouseUp", f, At(500, 50));
+            double perPixel = Num(f, "fdisplayDatalength") / Num(f, "disp_width");
+            int from = (int)(ModulePublic.r_dataStart + 200 * perPixel), to = (int)(ModulePublic.r_dataStart + 400 * perPixel);
+            var z6 = ModulePublic.P_data[5].Skip(from).Take(to - from).ToArray();
+            Assert.Equal(z6.Min(), ModulePublic.meanMaxMinData[5].fMin);
+            Assert.Equal(z6.Average(), ModulePublic.meanMaxMinData[5].fMean, 2);
+            Application.DoEvents();
+            mean.ShowMeanData();
+            Assert.Equal(z6.Max().ToString("0"), Get<ListView>(mean, "lvMean").Items[5].SubItems[1].Text);
+            mean.Close();
+            Assert.False(ModulePublic.bGetMeaning);
+        }
+
+        [Fact]
+        public void ReportOfAnalysedStudyHoldsPatientAndCounts()
+        {
+            using (new TempDatabase())
+            {
+                var f = Open(WriteRecording(dir));
+                // The first diary event is added by hand on the curve.
+                ModulePublic.Event_array = null;
+                typeof(pHDisplayForm).GetField("sDailyNoteFlag", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(f, "1006");
+                Call(f, "AddDailyNoteKeyup", At(400, 50));
+                using (new DialogCloser())
+                {
+                    Analyse(f);
+                    Call(f, "btnPictureCut_ItemClick", null, null);
+                }
+                string text = null;
+                var timer = new Timer { Interval = 50 };
+                timer.Tick += (s, e) =>
+                {
+                    var print = Application.OpenForms.OfType<PH_Report.FrmPrint>().FirstOrDefault();
+                    if (print == null || !print.Visible) return;
+                    timer.Stop();
+                    var report = (grproLib.GridppReport)print.GetType().GetField("Report", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(print);
+                    text = string.Join("|", Enumerable.Range(1, 18).Select(i => report.ControlByName("FH" + i.ToString("00")).AsStaticBox.Text))
+                        + "|" + report.ControlByName("Imp33").AsStaticBox.Text + "|" + report.ControlByName("Ress02").AsStaticBox.Text;
+                    print.Close();
+                };
+                timer.Start();
+                Call(f, "btnPrint_ItemClick", null, null);
+                timer.Dispose();
+                Assert.Contains("张三", text);
+                Assert.EndsWith("|5|3", text);
+                Assert.Equal("烧心", ModulePublic.PatientLogs[0, 0]);
+            }
         }
     }
 }
