@@ -29,6 +29,11 @@ namespace Impedance.Tests
         {
             SetCardFolder(card);
             ModulePublic.current_patient = new ModulePublic.Patient { ID = "P1", PatientName = "张三", Gender = "男", Age = 40, p_Birthday = "", p_symptom = "" };
+            // The program's defaults, which other files' readers may have changed.
+            ModulePublic.Device_fz = 1;
+            ModulePublic.Impedance_fz = 50;
+            ModulePublic.fImpendanceCorrectionValue = 100;
+            ModulePublic.bDeleteDeviceData = true;
         }
 
         public void Dispose()
@@ -70,7 +75,8 @@ namespace Impedance.Tests
                 Call(form, "dataDownloadForm_Load", form, EventArgs.Empty);
                 Call(form, "btnDownload_Click", form, EventArgs.Empty);
                 ((Thread)Get(form, "runThread")).Join();
-                while ((int)Get(form, "file_read_index") < (int)Get(form, "file_sum"))
+                // One file is parsed a tick: system.conf, then the .dat files.
+                for (int i = (int)Get(form, "file_sum"); i > 0; i--)
                     Call(form, "tmDown_Tick", form, EventArgs.Empty);
                 DataTable studies = new StudyBusiness().GetStudyByPID("P1");
                 foreach (DataRow row in studies.Rows)
@@ -192,15 +198,18 @@ namespace Impedance.Tests
                         started = true;
                         events.BeginInvoke((Action)(() =>
                         {
-                            // The custom event is marked as a cough through the grid's menu, then saved.
-                            var log = (BindingSource)Get(events, "bdsEventLog");
-                            log.Position = log.List.Cast<Model.EventLogEntity>().ToList().FindIndex(x => x.Event_str == "自定义");
-                            Call(events, "tsbChangeLog_Click", Get(events, "smKS"), EventArgs.Empty);
-                            ((TextBox)Get(events, "txtDeep1")).Text = "30";
-                            ((TextBox)Get(events, "txtDeep2")).Text = "35";
-                            Call(events, "btn_Save_Click", events, EventArgs.Empty);
-                            done = events.save_success;
-                            events.Close();
+                            try
+                            {
+                                // The custom event is marked as a cough through the grid's menu, then saved.
+                                var log = (BindingSource)Get(events, "bdsEventLog");
+                                log.Position = log.List.Cast<Model.EventLogEntity>().ToList().FindIndex(x => x.Event_str == "自定义");
+                                Call(events, "tsbChangeLog_Click", Get(events, "smKS"), EventArgs.Empty);
+                                ((TextBox)Get(events, "txtDeep1")).Text = "30";
+                                ((TextBox)Get(events, "txtDeep2")).Text = "35";
+                                Call(events, "btn_Save_Click", events, EventArgs.Empty);
+                                done = events.save_success;
+                            }
+                            finally { events.Close(); }
                         }));
                     }
                 };
