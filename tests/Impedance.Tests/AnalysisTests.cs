@@ -61,7 +61,7 @@ namespace Impedance.Tests
             {
                 int t = i / Fz;
                 ModulePublic.pH_data[0][i] = AcidStarts.Any(s => t >= s && t < s + 60) ? 2.5f : 6.0f;
-                ModulePublic.pH_voltage[0][i] = 100 * ModulePublic.pH_data[0][i];
+                ModulePublic.pH_voltage[0][i] = 800 + 60 * ModulePublic.pH_data[0][i];
             }
             ModulePublic.Impedance_data_length = n;
             ModulePublic.pH_data_length = n;
@@ -150,14 +150,15 @@ namespace Impedance.Tests
                 using (var set = new frmAnalyseSet())
                 {
                     set.frmAnalyseSet_Load(null, null);
-                    Get<TextBox>(set, "txtAcidity").Text = "2.0";
+                    Get<TextBox>(set, "txtPHCorrectionValue").Text = "2";
                     set.Bt_OK_Click(null, null);
                     Assert.Equal("参数设置成功！", closer.Texts.Single());
                 }
                 Analyse(Open(WriteRecording(dir)));
-                // pH 2.5 is no longer below the acid limit: every reflux counts as weakly acid.
+                // pH read 2 higher: the acid refluxes (2.5) become weakly acid, the others (6) non-acid.
                 Assert.Equal("0", ModulePublic.szImpedanceReflux[3, 0]);
-                Assert.Equal("5", ModulePublic.szImpedanceReflux[3, 1]);
+                Assert.Equal("3", ModulePublic.szImpedanceReflux[3, 1]);
+                Assert.Equal("2", ModulePublic.szImpedanceReflux[3, 2]);
             }
             finally
             {
