@@ -1073,7 +1073,8 @@ namespace Impedance
                 }
                 #endregion
                 #region PH数据滑动滤波
-                // pH results are written back into pH_data itself.
+                // pH results are written back into pH_data itself, so the sums slide over a copy
+                // of the unfiltered values.
                 th = new float[ModulePublic.pH_channel_number];
                 for (int k = 0; k <= ModulePublic.pH_channel_number - 1; k++)
                 {
@@ -1085,9 +1086,10 @@ namespace Impedance
                 }
                 for (int k = 0; k <= ModulePublic.pH_channel_number - 1; k++)
                 {
+                    float[] raw = (float[])ModulePublic.pH_data[k].Clone();
                     for (int j = itemp + 1; j < ModulePublic.pH_data_length - itemp; j++)
                     {
-                        th[k] = th[k] - ModulePublic.pH_data[k][j - itemp] + ModulePublic.pH_data[k][j];
+                        th[k] = th[k] - raw[j - itemp] + raw[j];
                         ModulePublic.pH_data[k][j] = th[k] / ModulePublic.iMoveFilterWindowlength;
                     }
                 }

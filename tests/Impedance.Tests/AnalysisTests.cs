@@ -209,6 +209,19 @@ namespace Impedance.Tests
         }
 
         [Fact]
+        public void MovingAverageStaysWithinTheTrace()
+        {
+            var f = Open(WriteRecording(dir));
+            using (new DialogCloser(DialogResult.Yes))
+                Call(f, "tsbMoveFilter_Click", null, EventArgs.Empty);
+            // A moving average of steps between pH 6 and 2.5 only ramps between them.
+            var ph = ModulePublic.pH_data[0];
+            Assert.InRange(ph.Min(), 2.5f - 1e-3f, 6f);
+            Assert.InRange(ph.Max(), 2.5f, 6f + 1e-3f);
+            Assert.InRange(ph[AcidStarts[0] * Fz], 2.6f, 5.9f);
+        }
+
+        [Fact]
         public void ReportOfAnalysedStudyHoldsPatientAndCounts()
         {
             using (new TempDatabase())
