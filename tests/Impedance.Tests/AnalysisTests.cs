@@ -4,6 +4,8 @@ using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using Impedance;
+using ImpedanceBusiness;
+using Model;
 using Xunit;
 
 namespace Impedance.Tests
@@ -226,16 +228,23 @@ namespace Impedance.Tests
         {
             using (new TempDatabase())
             {
+                var studies = new StudyBusiness();
+                studies.AddStudy(new StudyEntity { OperateCode = "90001", PatientCode = "A001", DataPath = "rec.phm" });
                 var f = Open(WriteRecording(dir));
+                ModulePublic.current_patient.studyId = "90001";
+                ModulePublic.bValidAnalysisAllTimes = false;
                 // The first diary event is added by hand on the curve.
                 ModulePublic.Event_array = null;
                 typeof(pHDisplayForm).GetField("sDailyNoteFlag", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(f, "1006");
                 Call(f, "AddDailyNoteKeyup", At(400, 50));
-                using (new DialogCloser())
+                using (new DialogCloser(DialogResult.Yes))
                 {
-                    Analyse(f);
+                    // The toolbar's analysis: its worker ends by saving the diagnosis text.
+                    Call(f, "btnAnalyse_ItemClick", null, null);
+                    for (int i = 0; i < 600 && !studies.ExistsDiagnoseReport("90001"); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
                     Call(f, "btnPictureCut_ItemClick", null, null);
                 }
+                Assert.Equal("是", studies.GetStudyByID("90001").Rows[0]["分析"]);
                 string text = null;
                 var timer = new Timer { Interval = 50 };
                 timer.Tick += (s, e) =>
@@ -254,6 +263,7 @@ namespace Impedance.Tests
                 Assert.Contains("张三", text);
                 Assert.EndsWith("|5|3", text);
                 Assert.Equal("烧心", ModulePublic.PatientLogs[0, 0]);
+                Assert.Equal("是", studies.GetStudyByID("90001").Rows[0]["打印"]);
             }
         }
     }
