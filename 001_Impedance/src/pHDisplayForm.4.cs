@@ -183,11 +183,11 @@ namespace Impedance
                                         if (DeleteSelect)
                                         { //删除操作
                                             // Delete mode: the episode under the mouse (inside
-                                            // m3..m4 horizontally and between this channel's
-                                            // bottom and the next channel's bottom vertically) is
-                                            // disabled and DeleteSelect is cleared, so only one
-                                            // episode is deleted per paint.
-                                            if (shuBiao_x > m3 && shuBiao_x < m4 && shuBiao_y > Height_end && shuBiao_y < Height_ZeroValue)
+                                            // m3..m4 horizontally and within this channel's row,
+                                            // in the picture's coordinates) is disabled and
+                                            // DeleteSelect is cleared, so only one episode is
+                                            // deleted per paint.
+                                            if (shuBiao_x > m3 && shuBiao_x < m4 && shuBiao_y > Height_start && shuBiao_y < Height_end)
                                             {
                                                 ModulePublic.m_ImpedanceReflux[jj][i].bflag = false;
                                                 gg.FillPolygon(new SolidBrush(Color.Transparent), temp_p);
@@ -202,7 +202,7 @@ namespace Impedance
                                         {
                                             gg.FillPolygon(new SolidBrush(brushcolor), temp_p);
                                             //鼠标移动的时候，加入鼠标框选颜色
-                                            if (shuBiao_x > m3 && shuBiao_x < m4 && shuBiao_y > Height_end && shuBiao_y < Height_ZeroValue)
+                                            if (shuBiao_x > m3 && shuBiao_x < m4 && shuBiao_y > Height_start && shuBiao_y < Height_end)
                                             {
                                                 gg.DrawPolygon(new Pen(Color.Red, 2), temp_p);
                                             }
@@ -242,7 +242,7 @@ namespace Impedance
                         {
                             if (DeleteSelect)
                             { //删除操作
-                                if (shuBiao_x > m3 && shuBiao_x < m4 && shuBiao_y > Height_end && shuBiao_y < Height_ZeroValue)
+                                if (shuBiao_x > m3 && shuBiao_x < m4 && shuBiao_y > Height_start && shuBiao_y < Height_end)
                                 {
                                     ModulePublic.m_ImpedanceReflux[jj][i].bflag = false;
                                 }

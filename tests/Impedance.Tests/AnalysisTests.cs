@@ -179,10 +179,12 @@ namespace Impedance.Tests
             Call(f, "WaveDrawPic");
             double perPixel = Num(f, "fdisplayDatalength") / Num(f, "disp_width");
             double chan_h = Num(f, "chan_h");
-            Call(f, "PictureWave_MouseClick", f, At(100 + (int)((mark.istart + mark.ilength / 2 - ModulePublic.r_dataStart) / perPixel), (int)(chan_h * 6.5)));
+            Call(f, "PictureWave_MouseClick", f, At(100 + (int)((mark.istart + mark.ilength / 2 - ModulePublic.r_dataStart) / perPixel), (int)(chan_h * 5.5)));
             using (new DialogCloser(DialogResult.Yes))
                 Call(f, "DeletePicture_Click", null, EventArgs.Empty);
             Call(f, "WaveDrawPic");
+            Assert.False(ModulePublic.m_ImpedanceReflux[5].First(r => r.istart == mark.istart).bflag);
+            Assert.True(ModulePublic.m_ImpedanceReflux[4].First(r => r.istart / Fz == 2300).bflag);
             Analyse(f);
             Assert.Equal("4", ModulePublic.szImpedanceReflux[3, 3]);
             Assert.DoesNotContain(ModulePublic.sumImpedanceReflux, r => r.istart / Fz == 2300);
