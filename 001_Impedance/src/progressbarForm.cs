@@ -23,10 +23,12 @@ namespace Impedance
             this.progressBar.Value = Impedance.clsCloud.progressBarAnalysisValue > progressBar.Maximum ? progressBar.Maximum : Impedance.clsCloud.progressBarAnalysisValue;
             // With the default Maximum of 100, a value of 37 gives "37%".
             this.Text = title + "..." + ((int)((double)this.progressBar.Value / this.progressBar.Maximum * 100)).ToString() + "%";
-            // The timer stops and the form closes itself once the bar is full.
+            // The timer stops and the form closes itself once the bar is full. Shown as a dialog,
+            // its result ends ShowDialog even when another window holds the focus.
             if (this.progressBar.Value >= this.progressBar.Maximum)
             {
                 this.tm1.Enabled = false;
+                this.DialogResult = DialogResult.OK;
                 this.Close();
             }
         }

@@ -142,6 +142,19 @@ namespace Impedance.Tests
         }
 
         [Fact]
+        public void FailedAnalysisEndsTheProgressAndTellsWhy()
+        {
+            var f = Open(WriteRecording(dir));
+            ModulePublic.Invalid_data = null;
+            using (var closer = new DialogCloser())
+            {
+                Analyse(f);
+                Assert.StartsWith("自动分析错误", closer.Texts.Last());
+            }
+            Assert.Equal(1000, clsCloud.progressBarAnalysisValue);
+        }
+
+        [Fact]
         public void ChangedSettingChangesNextAnalysis()
         {
             string file = Path.Combine(Application.StartupPath, "MedIni", "AnalyseParameter");
