@@ -4,6 +4,8 @@ using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using Impedance;
+using ImpedanceBusiness;
+using Model;
 using Xunit;
 
 namespace Impedance.Tests
@@ -61,7 +63,7 @@ namespace Impedance.Tests
             {
                 int t = i / Fz;
                 ModulePublic.pH_data[0][i] = AcidStarts.Any(s => t >= s && t < s + 60) ? 2.5f : 6.0f;
-                ModulePublic.pH_voltage[0][i] = 100 * ModulePublic.pH_data[0][i];
+                ModulePublic.pH_voltage[0][i] = 800 + 60 * ModulePublic.pH_data[0][i];
             }
             ModulePublic.Impedance_data_length = n;
             ModulePublic.pH_data_length = n;
@@ -140,6 +142,19 @@ namespace Impedance.Tests
         }
 
         [Fact]
+        public void FailedAnalysisEndsTheProgressAndTellsWhy()
+        {
+            var f = Open(WriteRecording(dir));
+            ModulePublic.Invalid_data = null;
+            using (var closer = new DialogCloser())
+            {
+                Analyse(f);
+                Assert.StartsWith("自动分析错误", closer.Texts.Last());
+            }
+            Assert.Equal(1000, clsCloud.progressBarAnalysisValue);
+        }
+
+        [Fact]
         public void ChangedSettingChangesNextAnalysis()
         {
             string file = Path.Combine(Application.StartupPath, "MedIni", "AnalyseParameter");
@@ -150,14 +165,15 @@ namespace Impedance.Tests
                 using (var set = new frmAnalyseSet())
                 {
                     set.frmAnalyseSet_Load(null, null);
-                    Get<TextBox>(set, "txtAcidity").Text = "2.0";
+                    Get<TextBox>(set, "txtPHCorrectionValue").Text = "2";
                     set.Bt_OK_Click(null, null);
                     Assert.Equal("参数设置成功！", closer.Texts.Single());
                 }
                 Analyse(Open(WriteRecording(dir)));
-                // pH 2.5 is no longer below the acid limit: every reflux counts as weakly acid.
+                // pH read 2 higher: the acid refluxes (2.5) become weakly acid, the others (6) non-acid.
                 Assert.Equal("0", ModulePublic.szImpedanceReflux[3, 0]);
-                Assert.Equal("5", ModulePublic.szImpedanceReflux[3, 1]);
+                Assert.Equal("3", ModulePublic.szImpedanceReflux[3, 1]);
+                Assert.Equal("2", ModulePublic.szImpedanceReflux[3, 2]);
             }
             finally
             {
@@ -176,10 +192,12 @@ namespace Impedance.Tests
             Call(f, "WaveDrawPic");
             double perPixel = Num(f, "fdisplayDatalength") / Num(f, "disp_width");
             double chan_h = Num(f, "chan_h");
-            Call(f, "PictureWave_MouseClick", f, At(100 + (int)((mark.istart + mark.ilength / 2 - ModulePublic.r_dataStart) / perPixel), (int)(chan_h * 6.5)));
+            Call(f, "PictureWave_MouseClick", f, At(100 + (int)((mark.istart + mark.ilength / 2 - ModulePublic.r_dataStart) / perPixel), (int)(chan_h * 5.5)));
             using (new DialogCloser(DialogResult.Yes))
                 Call(f, "DeletePicture_Click", null, EventArgs.Empty);
             Call(f, "WaveDrawPic");
+            Assert.False(ModulePublic.m_ImpedanceReflux[5].First(r => r.istart == mark.istart).bflag);
+            Assert.True(ModulePublic.m_ImpedanceReflux[4].First(r => r.istart / Fz == 2300).bflag);
             Analyse(f);
             Assert.Equal("4", ModulePublic.szImpedanceReflux[3, 3]);
             Assert.DoesNotContain(ModulePublic.sumImpedanceReflux, r => r.istart / Fz == 2300);
@@ -208,20 +226,40 @@ namespace Impedance.Tests
         }
 
         [Fact]
+        public void MovingAverageStaysWithinTheTrace()
+        {
+            var f = Open(WriteRecording(dir));
+            using (new DialogCloser(DialogResult.Yes))
+                Call(f, "tsbMoveFilter_Click", null, EventArgs.Empty);
+            // A moving average of steps between pH 6 and 2.5 only ramps between them.
+            var ph = ModulePublic.pH_data[0];
+            Assert.InRange(ph.Min(), 2.5f - 1e-3f, 6f);
+            Assert.InRange(ph.Max(), 2.5f, 6f + 1e-3f);
+            Assert.InRange(ph[AcidStarts[0] * Fz], 2.6f, 5.9f);
+        }
+
+        [Fact]
         public void ReportOfAnalysedStudyHoldsPatientAndCounts()
         {
             using (new TempDatabase())
             {
+                var studies = new StudyBusiness();
+                studies.AddStudy(new StudyEntity { OperateCode = "90001", PatientCode = "A001", DataPath = "rec.phm" });
                 var f = Open(WriteRecording(dir));
+                ModulePublic.current_patient.studyId = "90001";
+                ModulePublic.bValidAnalysisAllTimes = false;
                 // The first diary event is added by hand on the curve.
                 ModulePublic.Event_array = null;
                 typeof(pHDisplayForm).GetField("sDailyNoteFlag", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(f, "1006");
                 Call(f, "AddDailyNoteKeyup", At(400, 50));
-                using (new DialogCloser())
+                using (new DialogCloser(DialogResult.Yes))
                 {
-                    Analyse(f);
+                    // The toolbar's analysis: its worker ends by saving the diagnosis text.
+                    Call(f, "btnAnalyse_ItemClick", null, null);
+                    for (int i = 0; i < 600 && !studies.ExistsDiagnoseReport("90001"); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
                     Call(f, "btnPictureCut_ItemClick", null, null);
                 }
+                Assert.Equal("是", studies.GetStudyByID("90001").Rows[0]["分析"]);
                 string text = null;
                 var timer = new Timer { Interval = 50 };
                 timer.Tick += (s, e) =>
@@ -240,6 +278,7 @@ namespace Impedance.Tests
                 Assert.Contains("张三", text);
                 Assert.EndsWith("|5|3", text);
                 Assert.Equal("烧心", ModulePublic.PatientLogs[0, 0]);
+                Assert.Equal("是", studies.GetStudyByID("90001").Rows[0]["打印"]);
             }
         }
     }
