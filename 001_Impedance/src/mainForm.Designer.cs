@@ -80,31 +80,6 @@ namespace Impedance
             this.Splitter1 = new Splitter();
             this.Splitter2 = new Splitter();
             this.GroupBox3 = new GroupBox();
-            this.Panel1 = new Panel();
-            this.Panel4 = new Panel();
-            this.Panel5 = new Panel();
-            this.Panel6 = new Panel();
-            this.Panel7 = new Panel();
-            this.GroupBox1 = new GroupBox();
-            this.GroupBox2 = new GroupBox();
-            this.RichTextBox1 = new RichTextBox();
-            this.PictureBox1 = new PictureBox();
-            this.lbPatientName = new Label();
-            this.lbPatientID = new Label();
-            this.LabBeizhu = new Label();
-            this.LabPhone = new Label();
-            this.LabM = new Label();
-            this.LabAge = new Label();
-            this.LabGender = new Label();
-            this.LabName = new Label();
-            this.LabID = new Label();
-            this.Label1 = new Label();
-            this.Label2 = new Label();
-            this.Label3 = new Label();
-            this.Label4 = new Label();
-            this.Label5 = new Label();
-            this.Label6 = new Label();
-            this.Label7 = new Label();
             this.Label11 = new Label();
             this.Label8 = new Label();
             this.Label9 = new Label();
@@ -116,10 +91,6 @@ namespace Impedance
             this.cmbOperator = new ComboBoxEdit();
             this.btnDownload = new SimpleButton();
             this.btnSearch = new SimpleButton();
-            this.simpleButton1 = new SimpleButton();
-            this.simpleButton3 = new SimpleButton();
-            this.simpleButton4 = new SimpleButton();
-            this.simpleButton5 = new SimpleButton();
             this.label13 = new Label();
             this.edtCode = new TextEdit();
             this.label14 = new Label();
@@ -858,38 +829,6 @@ namespace Impedance
             //
             this.tm_timeout.Interval = 1000;
             this.tm_timeout.Tick += new System.EventHandler(this.tm_timeout_Tick);
-            //
-            // unused layout parts
-            //
-            this.Panel1.Name = "Panel1";
-            this.Panel4.Name = "Panel4";
-            this.Panel5.Name = "Panel5";
-            this.Panel6.Name = "Panel6";
-            this.Panel7.Name = "Panel7";
-            this.GroupBox1.Name = "GroupBox1";
-            this.GroupBox2.Name = "GroupBox2";
-            this.RichTextBox1.Name = "RichTextBox1";
-            this.PictureBox1.Name = "PictureBox1";
-            this.lbPatientName.Name = "lbPatientName";
-            this.lbPatientID.Name = "lbPatientID";
-            this.LabBeizhu.Name = "LabBeizhu";
-            this.LabPhone.Name = "LabPhone";
-            this.LabM.Name = "LabM";
-            this.LabAge.Name = "LabAge";
-            this.LabGender.Name = "LabGender";
-            this.LabName.Name = "LabName";
-            this.LabID.Name = "LabID";
-            this.Label1.Name = "Label1";
-            this.Label2.Name = "Label2";
-            this.Label3.Name = "Label3";
-            this.Label4.Name = "Label4";
-            this.Label5.Name = "Label5";
-            this.Label6.Name = "Label6";
-            this.Label7.Name = "Label7";
-            this.simpleButton1.Name = "simpleButton1";
-            this.simpleButton3.Name = "simpleButton3";
-            this.simpleButton4.Name = "simpleButton4";
-            this.simpleButton5.Name = "simpleButton5";
             //
             // mainForm
             //
