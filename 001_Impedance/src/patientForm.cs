@@ -189,20 +189,7 @@ namespace Impedance
             this.txtPhone = new TextBox(); this.txtAddress = new TextBox(); this.txtSymptom = new TextBox(); this.txtHospitalNo = new TextBox();
             this.txtDiagnosis = new TextBox(); this.txtMedication = new TextBox(); this.txtPatientID = new TextBox(); this.txtRemark = new TextBox();
             Control[] inputs = { txtCode, txtName, cmbGender, txtAge, txtHigh, txtWeight, cmbMariage, txtBirthday, txtPhone, txtAddress, txtSymptom, txtHospitalNo, txtDiagnosis, txtMedication, txtPatientID, txtRemark };
-            // 两列排列：标签宽80，输入框宽180
-            for (int i = 0; i < inputs.Length; i++)
-            {
-                int x = 15 + (i % 2) * 290, y = 20 + (i / 2) * 32;
-                Label label = new Label();
-                label.Location = new System.Drawing.Point(x, y + 3);
-                label.Size = new System.Drawing.Size(80, 20);
-                label.Text = titles[i] + "：";
-                inputs[i].Location = new System.Drawing.Point(x + 85, y);
-                inputs[i].Size = new System.Drawing.Size(180, 21);
-                inputs[i].TabIndex = i;
-                this.Controls.Add(label);
-                this.Controls.Add(inputs[i]);
-            }
+            FormLayout.AddInputs(this, titles, inputs, 20);
             this.cmbGender.Items.AddRange(new object[] { "男", "女" });
             this.cmbMariage.Items.AddRange(new object[] { "已婚", "未婚" });
             this.chkChildren = new CheckBox();
@@ -211,18 +198,7 @@ namespace Impedance
             this.chkChildren.Text = "婴幼儿";
             this.Controls.Add(this.chkChildren);
             this.btnNew = new SimpleButton(); this.btnAdd = new SimpleButton(); this.btnUpdate = new SimpleButton(); this.btnDelete = new SimpleButton(); this.btnClose = new SimpleButton();
-            SimpleButton[] buttons = { btnNew, btnAdd, btnUpdate, btnDelete, btnClose };
-            string[] captions = { "清空", "添加", "修改", "删除", "关闭" };
-            EventHandler[] handlers = { btnNew_Click, btnAdd_Click, btnUpdate_Click, btnDelete_Click, btnClose_Click };
-            for (int i = 0; i < buttons.Length; i++)
-            {
-                buttons[i].Location = new System.Drawing.Point(80 + i * 95, 315);
-                buttons[i].Size = new System.Drawing.Size(85, 28);
-                buttons[i].TabIndex = 20 + i;
-                buttons[i].Text = captions[i];
-                buttons[i].Click += handlers[i];
-                this.Controls.Add(buttons[i]);
-            }
+            FormLayout.AddButtons(this, new SimpleButton[] { btnNew, btnAdd, btnUpdate, btnDelete, btnClose }, new EventHandler[] { btnNew_Click, btnAdd_Click, btnUpdate_Click, btnDelete_Click, btnClose_Click }, 315);
             this.ClientSize = new System.Drawing.Size(590, 360);
             this.FormBorderStyle = FormBorderStyle.FixedDialog;
             this.MaximizeBox = false;

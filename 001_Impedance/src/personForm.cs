@@ -139,32 +139,9 @@ namespace Impedance
             this.txtCode = new TextBox(); this.txtName = new TextBox(); this.txtContact = new TextBox();
             this.txtAddress = new TextBox(); this.txtEmployer = new TextBox(); this.txtRemark = new TextBox();
             Control[] inputs = { cmbPosition, txtCode, txtName, txtContact, txtAddress, txtEmployer, txtRemark };
-            for (int i = 0; i < inputs.Length; i++)
-            {
-                int x = 15 + (i % 2) * 290, y = 230 + (i / 2) * 32;
-                Label label = new Label();
-                label.Location = new System.Drawing.Point(x, y + 3);
-                label.Size = new System.Drawing.Size(80, 20);
-                label.Text = titles[i] + "：";
-                inputs[i].Location = new System.Drawing.Point(x + 85, y);
-                inputs[i].Size = new System.Drawing.Size(180, 21);
-                inputs[i].TabIndex = i;
-                this.Controls.Add(label);
-                this.Controls.Add(inputs[i]);
-            }
+            FormLayout.AddInputs(this, titles, inputs, 230);
             this.btnNew = new SimpleButton(); this.btnAdd = new SimpleButton(); this.btnUpdate = new SimpleButton(); this.btnDelete = new SimpleButton(); this.btnClose = new SimpleButton();
-            SimpleButton[] buttons = { btnNew, btnAdd, btnUpdate, btnDelete, btnClose };
-            string[] captions = { "清空", "添加", "修改", "删除", "关闭" };
-            EventHandler[] handlers = { btnNew_Click, btnAdd_Click, btnUpdate_Click, btnDelete_Click, btnClose_Click };
-            for (int i = 0; i < buttons.Length; i++)
-            {
-                buttons[i].Location = new System.Drawing.Point(80 + i * 95, 365);
-                buttons[i].Size = new System.Drawing.Size(85, 28);
-                buttons[i].TabIndex = 20 + i;
-                buttons[i].Text = captions[i];
-                buttons[i].Click += handlers[i];
-                this.Controls.Add(buttons[i]);
-            }
+            FormLayout.AddButtons(this, new SimpleButton[] { btnNew, btnAdd, btnUpdate, btnDelete, btnClose }, new EventHandler[] { btnNew_Click, btnAdd_Click, btnUpdate_Click, btnDelete_Click, btnClose_Click }, 365);
             this.ClientSize = new System.Drawing.Size(590, 410);
             this.FormBorderStyle = FormBorderStyle.FixedDialog;
             this.MaximizeBox = false;
