@@ -42,7 +42,7 @@ namespace Impedance
             try
             {
                 // 数据库路径取连接串的Data Source，数据文件在其上一级目录的phfiles下
-                string dbFile = OleHelper.ConnectionString.Substring(OleHelper.ConnectionString.IndexOf("Data Source=") + 12).Replace('\\', Path.DirectorySeparatorChar);
+                string dbFile = Jet.JetEngine.DataSource(OleHelper.ConnectionString);
                 string phPath = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(dbFile)), "phfiles");
                 string bakPath = Path.Combine(txtPath.Text, "数据备份" + DateTime.Now.ToString("yyyyMMddHHmmss"));
                 Directory.CreateDirectory(Path.Combine(bakPath, "Data"));
