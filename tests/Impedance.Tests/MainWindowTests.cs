@@ -5,24 +5,15 @@ using Impedance.Forms;
 using ImpedanceBusiness;
 using Model;
 using Xunit;
+using static Impedance.Tests.PatientFormTests;
 
 namespace Impedance.Tests
 {
     public class MainWindowTests
     {
-        private static object Field(object form, string name)
-        {
-            return form.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form);
-        }
-
         private static void Call(object form, string name, params object[] args)
         {
             form.GetType().GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(form, args);
-        }
-
-        private static void SetText(object form, string name, string text)
-        {
-            ((Control)Field(form, name)).Text = text;
         }
 
         [Fact]
@@ -34,21 +25,21 @@ namespace Impedance.Tests
             {
                 Call(login, "loginForm_Load", login, EventArgs.Empty);
                 Assert.True(new UserBusiness().ExistsUserTable());
-                SetText(login, "txtRegUserName", "doc");
-                SetText(login, "txtRegPhone", "13800000000");
-                SetText(login, "txtRegPassword", "pw1");
-                SetText(login, "txtRegPassword2", "pw1");
+                Set(login, "txtRegUserName", "doc");
+                Set(login, "txtRegPhone", "13800000000");
+                Set(login, "txtRegPassword", "pw1");
+                Set(login, "txtRegPassword2", "pw1");
                 Call(login, "btnRegOK_Click", login, EventArgs.Empty);
                 Assert.Equal("注册成功，请登录！", closer.Texts[0]);
 
                 ModulePublic.currentLoginUser = "";
-                SetText(login, "txtUserName", "13800000000");
-                SetText(login, "txtPassword", "wrong");
+                Set(login, "txtUserName", "13800000000");
+                Set(login, "txtPassword", "wrong");
                 Call(login, "btnLogin_Click", login, EventArgs.Empty);
                 Assert.Equal("用户名或密码错误！", closer.Texts[1]);
                 Assert.Equal("", ModulePublic.currentLoginUser);
 
-                SetText(login, "txtPassword", "pw1");
+                Set(login, "txtPassword", "pw1");
                 Call(login, "btnLogin_Click", login, EventArgs.Empty);
                 Assert.Equal("doc", ModulePublic.currentLoginUser);
                 Assert.Equal("13800000000", ModulePublic.currentLoginPhoneNumber);
@@ -68,12 +59,12 @@ namespace Impedance.Tests
                 for (int i = 1; i <= 101; i++)
                     patients.AddPatient(new PatientEntity { Code = "P" + i.ToString("000"), Name = "王" + i, Age = 40 });
 
-                SetText(main, "edtCode", "P007");
+                Set(main, "edtCode", "P007");
                 Call(main, "btnSearch_Click", main, EventArgs.Empty);
                 Assert.Equal(1, ((BindingSource)Field(main, "bdsPatient")).Count);
                 Assert.Equal("P007", ((Label)Field(main, "lblCode")).Text);
 
-                SetText(main, "edtCode", "");
+                Set(main, "edtCode", "");
                 main.getLoadData();
                 Assert.Equal(100, ((BindingSource)Field(main, "bdsPatient")).Count);
                 var next = (ToolStripItem)Field(main, "bindingNavigatorMoveNextItem");

@@ -11,9 +11,14 @@ namespace Impedance.Tests
 {
     public class PatientFormTests
     {
+        internal static object Field(object form, string field)
+        {
+            return form.GetType().GetField(field, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(form);
+        }
+
         internal static void Set(object form, string field, string text)
         {
-            ((Control)form.GetType().GetField(field, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(form)).Text = text;
+            ((Control)Field(form, field)).Text = text;
         }
 
         internal static void Click(object form, string handler)
@@ -78,7 +83,7 @@ namespace Impedance.Tests
                 using (patientForm form = new patientForm())
                 {
                     Click(form, "patientForm_Load");
-                    Assert.Equal("赵六", ((Control)form.GetType().GetField("txtName", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form)).Text);
+                    Assert.Equal("赵六", ((Control)Field(form, "txtName")).Text);
                     Click(form, "btnDelete_Click");
                 }
                 Assert.True(patients.ExistsPatient("P02"));
