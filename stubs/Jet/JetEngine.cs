@@ -40,7 +40,7 @@ namespace Jet
             return conn;
         }
 
-        public static DbCommand Command(DbConnection conn, string sql, object[] values)
+        static DbCommand Command(DbConnection conn, string sql, object[] values)
         {
             DbCommand cmd = conn.CreateCommand();
             cmd.CommandText = ToSqlite(sql);
@@ -76,7 +76,7 @@ namespace Jet
         }
 
         /// <summary>Turns the Jet-only forms of a statement into SQLite's; text literals stay as they are.</summary>
-        public static string ToSqlite(string sql)
+        static string ToSqlite(string sql)
         {
             // SELECT TOP n ... → SELECT ... LIMIT n
             Match top = Regex.Match(sql, @"^(\s*select\s+)top\s+(\d+)\s+", RegexOptions.IgnoreCase);
