@@ -8,7 +8,7 @@ namespace Impedance.Tests
 {
     /// <summary>
     /// While alive, closes every modal dialog (MessageBox.Show, Form.ShowDialog) that opens on the
-    /// thread that made it, answering <see cref="Answer"/>, and records its text and caption.
+    /// thread that made it, answering the given result, and records its text.
     /// Create it on the test's thread: a WinForms timer polls Application.OpenForms inside the
     /// dialog's own message loop.
     /// </summary>
@@ -20,21 +20,18 @@ namespace Impedance.Tests
         // so the close runs after the tick, leaving the timer free to answer that one too.
         private readonly HashSet<Form> closing = new HashSet<Form>();
 
-        /// <summary>The result given to each dialog (default OK); may be changed between dialogs.</summary>
-        public DialogResult Answer { get; set; }
+        /// <summary>The result given to each dialog (default OK).</summary>
+        private readonly DialogResult answer;
 
         /// <summary>Message text of each closed message box (a form's Text for other dialogs), in order.</summary>
         public List<string> Texts { get; } = new List<string>();
-
-        /// <summary>Caption of each closed dialog, in order.</summary>
-        public List<string> Captions { get; } = new List<string>();
 
         /// <summary>When set, a file dialog (open or save) gets this file name and is accepted.</summary>
         public string FileName { get; set; }
 
         public DialogCloser(DialogResult answer = DialogResult.OK)
         {
-            Answer = answer;
+            this.answer = answer;
             timer.Tick += (s, e) => CloseModal();
             timer.Start();
         }
@@ -52,8 +49,6 @@ namespace Impedance.Tests
                 }
                 FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
                 Texts.Add(text != null ? (string)text.GetValue(form) : form.Text);
-                Captions.Add(form.Text);
-                DialogResult answer = Answer;
                 closing.Add(form);
                 form.BeginInvoke((Action)(() => { if (!form.IsDisposed) form.DialogResult = answer; closing.Remove(form); }));
             }
