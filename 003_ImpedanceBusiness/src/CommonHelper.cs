@@ -88,7 +88,7 @@ public static class CommonHelper
     /// </summary>
     public static string GetSqlString(string value)
     {
-        return value == null ? "" : value.Replace("'", "''");
+        return ImpedanceBusiness.SystemBusiness.EscapeSql(value);
     }
 
     /// <summary>
