@@ -17,14 +17,11 @@ namespace Impedance.Tests
         /// <summary>Folder holding the database file.</summary>
         public string Folder { get; } = Path.Combine(Path.GetTempPath(), "gi-" + Guid.NewGuid().ToString("N"));
 
-        /// <summary>Full path of the database file (GI.mdb).</summary>
-        public string File => Path.Combine(Folder, "GI.mdb");
-
         public TempDatabase()
         {
             Directory.CreateDirectory(Folder);
             OleHelper.SchemaFile = Path.Combine(Path.GetDirectoryName(typeof(TempDatabase).Assembly.Location), "Data", "GI.sql");
-            OleHelper.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + File;
+            OleHelper.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path.Combine(Folder, "GI.mdb");
         }
 
         public void Dispose()
