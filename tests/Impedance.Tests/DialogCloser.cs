@@ -20,8 +20,8 @@ namespace Impedance.Tests
         // so the close runs after the tick, leaving the timer free to answer that one too.
         private readonly HashSet<Form> closing = new HashSet<Form>();
 
-        /// <summary>The result given to each dialog (default OK).</summary>
-        private readonly DialogResult answer;
+        /// <summary>The result given to each dialog (default OK); may change between dialogs.</summary>
+        public DialogResult Answer { get; set; }
 
         /// <summary>Message text of each closed message box (a form's Text for other dialogs), in order.</summary>
         public List<string> Texts { get; } = new List<string>();
@@ -31,7 +31,7 @@ namespace Impedance.Tests
 
         public DialogCloser(DialogResult answer = DialogResult.OK)
         {
-            this.answer = answer;
+            Answer = answer;
             timer.Tick += (s, e) => CloseModal();
             timer.Start();
         }
@@ -50,7 +50,7 @@ namespace Impedance.Tests
                 FieldInfo text = form.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic);
                 Texts.Add(text != null ? (string)text.GetValue(form) : form.Text);
                 closing.Add(form);
-                form.BeginInvoke((Action)(() => { if (!form.IsDisposed) form.DialogResult = answer; closing.Remove(form); }));
+                form.BeginInvoke((Action)(() => { if (!form.IsDisposed) form.DialogResult = Answer; closing.Remove(form); }));
             }
         }
 
