@@ -38,7 +38,7 @@ namespace Impedance.Tests
         {
             var cls = new ClsData();
             cls.ClearDataBuffer();
-            ModulePublic.Invalid_data = null;
+            ModulePublic.Invalid_data = null; ModulePublic.temperatureData = null; ModulePublic.CurrentA = null;
             cls.NewCatheter();
             ModulePublic.MedPICatheter.sCatheterType = "MS-p1-I8-01";
             ModulePublic.pH_fz = 1;
