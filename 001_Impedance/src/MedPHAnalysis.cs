@@ -3138,20 +3138,15 @@ namespace Impedance
 
         /// <summary>
         /// 反流结果与正常值（酸、弱酸和非酸）：行为酸/弱酸/非酸反流，
-        /// 列为直立位次数、卧位次数、总次数、正常值、结果
+        /// 列为直立位次数、卧位次数、总次数、正常值、结果（正常值与结果两列留空）
         /// </summary>
         public void RefluxResultNormalValue1()
         {
             int[,] iCount = CountRefluxByPosition(true);
             if (iCount == null) return;
-            int[] iNormal = { 50, 33, 15 };
             for (int i = 0; i < 3; i++)
-            {
                 for (int j = 0; j < 3; j++)
                     ModulePublic.szRefluxResultNormalValue1[i, j] = iCount[i, j].ToString();
-                ModulePublic.szRefluxResultNormalValue1[i, 3] = "≤" + iNormal[i].ToString();
-                ModulePublic.szRefluxResultNormalValue1[i, 4] = iCount[i, 2] > iNormal[i] ? "异常" : "正常";
-            }
         }
 
         /// <summary>

@@ -68,7 +68,7 @@ namespace Impedance
                         str = ModulePublic.Impedance_data[0].Length.ToString() + "," + ModulePublic.Impedance_channel_number.ToString();
                         streamWriter.WriteLine(str);
                         streamWriter.WriteLine("");
-                        for (int j = 0; j < ModulePublic.Impedance_data[0].Length - 1; ++j)
+                        for (int j = 0; j < ModulePublic.Impedance_data[0].Length; ++j)
                         {
                             // Impedance row keys are offset by 60000000 so they stay distinct from
                             // the pH keys.

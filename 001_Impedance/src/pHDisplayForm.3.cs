@@ -527,6 +527,12 @@ namespace Impedance
 
         private void DrawImage(int start_index, Graphics g, float chan_h)
         {
+            // The buffer follows disp_width, which each draw takes from the window's size.
+            if (ClsShowCloundImage.show_BufferImpedance.GetLength(1) != disp_width)
+            {
+                ClsShowCloundImage.show_BufferImpedance = new float[ModulePublic.Impedance_channel_number, disp_width];
+                ClearCloundImageBuffer();
+            }
             ClsShowCloundImage.GetImageData(start_index, disp_width, fdisplayDatalength);
             if (ClsShowCloundImage.show_BufferImpedance == null)
             {

@@ -41,6 +41,8 @@ Public Class FrmPrint
                                       ByVal impedanceRefluxResult_GAS(,) As String, ByVal sDiagnosticDescription As String, ByVal sDiagnosticResults As String,
                                       ByVal iAdultOrChild As Integer, ByVal refluxAnalysis2(,) As String
                                      ) As Boolean
+        ' A report handed its data is not the settings preview, whatever FrmSetup left set.
+        frmSetupType = False
         '判断开入的参数是否齐全
         If allPatientInfo.Length <> 16 Then
             MessageBox.Show("allPatientInfo 数组长度不够，必须初始化为 allPatientInfo(16) ！")

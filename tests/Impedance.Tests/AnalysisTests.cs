@@ -137,7 +137,6 @@ namespace Impedance.Tests
             Assert.Equal("5", ModulePublic.szImpedanceReflux[3, 3]);
             Assert.Equal("3", ModulePublic.szRefluxResultNormalValue1[0, 2]);
             Assert.Equal("2", ModulePublic.szRefluxResultNormalValue1[1, 2]);
-            Assert.Equal("正常", ModulePublic.szRefluxResultNormalValue1[0, 4]);
             Assert.Equal("5", ModulePublic.szRefluxResultNormalValue2[0, 2]);
         }
 
@@ -258,6 +257,8 @@ namespace Impedance.Tests
                     Call(f, "btnAnalyse_ItemClick", null, null);
                     for (int i = 0; i < 600 && !studies.ExistsDiagnoseReport("90001"); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
                     Call(f, "btnPictureCut_ItemClick", null, null);
+                    // The report settings dialog, opened and closed first, leaves the report filled.
+                    Call(f, "btnItemPrintSet_ItemClick", null, null);
                 }
                 Assert.Equal("是", studies.GetStudyByID("90001").Rows[0]["分析"]);
                 string text = null;

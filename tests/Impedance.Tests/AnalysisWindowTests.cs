@@ -100,6 +100,35 @@ namespace Impedance.Tests
         }
 
         [Fact]
+        public void CloudViewDrawsInTheMaximisedWindow()
+        {
+            string path = Path.Combine(dir, "rec.phm");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            {
+                frm.Size = new System.Drawing.Size(1920, 1040);
+                Call(frm, "btnShowMode_ItemClick", frm, null);
+                Call(frm, "Timer1_Tick", frm, EventArgs.Empty);
+                Assert.Equal((int)Field(frm, "disp_width"), ClsShowCloundImage.bitmap.Width);
+            }
+        }
+
+        [Fact]
+        public void CsvHoldsEveryImpedanceSample()
+        {
+            string path = Path.Combine(dir, "rec.phm"), csv = Path.Combine(dir, "rec.csv");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            {
+                closer.FileName = csv;
+                Call(frm, "barExportExcel_ItemClick", frm, null);
+            }
+            var lines = File.ReadAllLines(csv).ToList();
+            string header = lines[lines.IndexOf("Impedance Array") + 1];
+            Assert.Equal(header.Split(',')[0], lines.Count(l => l.StartsWith("6")).ToString());
+        }
+
+        [Fact]
         public void EventInsertedOnTheCurveIsInTheFileAfterSave()
         {
             string path = Path.Combine(dir, "rec.phm");

@@ -13,11 +13,6 @@ namespace Impedance.Forms
     /// </summary>
     public class PatientCheckForm : XtraForm
     {
-        internal Label lblCode;
-        internal TextBox edtCode;
-        internal Label lblName;
-        internal TextBox edtName;
-        internal SimpleButton btnSearch;
         internal DataGridView dgvPatient;
         internal SimpleButton btnOK;
         internal SimpleButton btnCancel;
@@ -48,7 +43,8 @@ namespace Impedance.Forms
         private void LoadData()
         {
             PatientBusiness business = new PatientBusiness();
-            Page page = business.GetPatientByKey(edtCode.Text.Trim(), edtName.Text.Trim(), "", "", "", 1, 1000);
+            // 全部病人，一页取完
+            Page page = business.GetPatientByKey("", "", "", "", "", 1, int.MaxValue);
             DataTable dt = page?.data;
             if (dt != null)
             {
@@ -60,11 +56,6 @@ namespace Impedance.Forms
                 }
             }
             dgvPatient.DataSource = dt;
-        }
-
-        private void btnSearch_Click(object sender, EventArgs e)
-        {
-            LoadData();
         }
 
         private void btnOK_Click(object sender, EventArgs e)
@@ -96,41 +87,19 @@ namespace Impedance.Forms
 
         private void InitializeComponent()
         {
-            this.lblCode = new Label();
-            this.edtCode = new TextBox();
-            this.lblName = new Label();
-            this.edtName = new TextBox();
-            this.btnSearch = new SimpleButton();
             this.dgvPatient = new DataGridView();
             this.btnOK = new SimpleButton();
             this.btnCancel = new SimpleButton();
             ((System.ComponentModel.ISupportInitialize)(this.dgvPatient)).BeginInit();
             this.SuspendLayout();
-            this.lblCode.AutoSize = true;
-            this.lblCode.Location = new Point(12, 16);
-            this.lblCode.Text = "病人编号：";
-            this.edtCode.Location = new Point(80, 12);
-            this.edtCode.Size = new Size(120, 21);
-            this.edtCode.TabIndex = 0;
-            this.lblName.AutoSize = true;
-            this.lblName.Location = new Point(215, 16);
-            this.lblName.Text = "病人名称：";
-            this.edtName.Location = new Point(283, 12);
-            this.edtName.Size = new Size(120, 21);
-            this.edtName.TabIndex = 1;
-            this.btnSearch.Location = new Point(420, 10);
-            this.btnSearch.Size = new Size(80, 25);
-            this.btnSearch.TabIndex = 2;
-            this.btnSearch.Text = "查询";
-            this.btnSearch.Click += new EventHandler(this.btnSearch_Click);
             this.dgvPatient.AllowUserToAddRows = false;
             this.dgvPatient.AllowUserToDeleteRows = false;
             this.dgvPatient.Anchor = AnchorStyles.Top | AnchorStyles.Bottom | AnchorStyles.Left | AnchorStyles.Right;
-            this.dgvPatient.Location = new Point(12, 45);
+            this.dgvPatient.Location = new Point(12, 12);
             this.dgvPatient.MultiSelect = false;
             this.dgvPatient.ReadOnly = true;
             this.dgvPatient.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
-            this.dgvPatient.Size = new Size(600, 300);
+            this.dgvPatient.Size = new Size(600, 333);
             this.dgvPatient.TabIndex = 3;
             this.dgvPatient.CellDoubleClick += (s, e) => { if (e.RowIndex >= 0) btnOK_Click(s, e); };
             this.btnOK.Anchor = AnchorStyles.Bottom | AnchorStyles.Right;
@@ -147,11 +116,6 @@ namespace Impedance.Forms
             this.btnCancel.Click += new EventHandler(this.btnCancel_Click);
             this.CancelButton = this.btnCancel;
             this.ClientSize = new Size(624, 392);
-            this.Controls.Add(this.lblCode);
-            this.Controls.Add(this.edtCode);
-            this.Controls.Add(this.lblName);
-            this.Controls.Add(this.edtName);
-            this.Controls.Add(this.btnSearch);
             this.Controls.Add(this.dgvPatient);
             this.Controls.Add(this.btnOK);
             this.Controls.Add(this.btnCancel);
