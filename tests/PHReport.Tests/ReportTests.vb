@@ -80,8 +80,6 @@ Public Class ReportTests
     End Function
 
     Private Shared Function OpenPrint(ByVal name As String, ByVal catheter As String, Optional ByVal resultRows As Integer = 3) As FrmPrint
-        ' 与 FrmMain 打开打印窗体时一样，先退出报表设置的预览状态
-        GetType(FrmPrint).Assembly.GetType("PH_Report.Module1").GetField("frmSetupType").SetValue(Nothing, False)
         Dim f As New FrmPrint
         Assert.True(Fill(f, name, catheter, resultRows))
         Handler(f, "Form1_Load")
