@@ -98,7 +98,7 @@ namespace Impedance
             }
             else if (value <= iImpedanceBarMin)
             {
-                return ImpedancePColor[colorwidth - 1];
+                return ImpedancePColor[Math.Max(colorwidth - 1, 0)];
             }
             else
             {
@@ -208,6 +208,10 @@ namespace Impedance
                 int iClrB = cl11.B + m * bae_ClrB;
                 ImpedancePColor[m + 255] = Color.FromArgb(iClrR, iClrG, iClrB);
             }
+            for (int m = 2 * baeColorClr; m < ImpedancePColor.Length; m++)
+            {
+                ImpedancePColor[m] = ImpedancePColor[2 * baeColorClr - 1];
+            }
            
         }
         private static int CalculateColorValue(int startValue, int endValue, int totalSteps, int currentStep)
@@ -257,14 +261,14 @@ namespace Impedance
             Point pLeft = new Point(iStartX, iStarp1);
             Point pRight = new Point(iStartX + 20, iStarp1);//上横线
             g.DrawLine(penRec, pLeft, pRight);
-            pLeft = new Point(iStartX, iColorBarHeight);
-            pRight = new Point(iStartX + 20, iColorBarHeight);//下横线
+            pLeft = new Point(iStartX, iStarp1 + iColorBarHeight);
+            pRight = new Point(iStartX + 20, iStarp1 + iColorBarHeight);//下横线
             g.DrawLine(penRec, pLeft, pRight);
             pLeft = new Point(iStartX, iStarp1);
-            pRight = new Point(iStartX, iColorBarHeight);//左竖线
+            pRight = new Point(iStartX, iStarp1 + iColorBarHeight);//左竖线
             g.DrawLine(penRec, pLeft, pRight);
             pLeft = new Point(iStartX + 20, iStarp1);
-            pRight = new Point(iStartX + 20, iColorBarHeight);//右竖线
+            pRight = new Point(iStartX + 20, iStarp1 + iColorBarHeight);//右竖线
             g.DrawLine(penRec, pLeft, pRight);
 
             // Stores the top, bottom and zero mark positions in public fields so they can be used
@@ -276,7 +280,7 @@ namespace Impedance
             g.DrawString("(Ω)" + Environment.NewLine + iImpedanceBarMax.ToString(), new Font("宋体", 15, FontStyle.Regular, GraphicsUnit.Pixel),
                 (new SolidBrush(Color.Black)), new Point(iStartX - 5, iStarp1 - 35));//顶端的数字加底端的数字  
             g.DrawString(iImpedanceBarMin.ToString(), new Font("宋体", 15, FontStyle.Regular, GraphicsUnit.Pixel),
-                (new SolidBrush(Color.Black)), new Point(iStartX - 5, iColorBarHeight + 5));//顶端的数字加底端的数字     
+                (new SolidBrush(Color.Black)), new Point(iStartX - 5, iStarp1 + iColorBarHeight + 5));//顶端的数字加底端的数字     
         }
 
         public static void ChangeColorBarValue(ColorBarTpye colorbartype, ColorBarProcess colorbarprocess)
