@@ -1485,9 +1485,8 @@ namespace Impedance
                             int j = 0;
                             while (j <= ModulePublic.pH_data_length - 1)
                             {
-                                // Integer division truncates pH to whole units after the ×10
-                                // round, so 6.87 becomes 6, not 6.8.
-                                ModulePublic.pH_data[i][j] = Convert.ToInt32(r.ReadSingle() * 10) / 10;
+                                // pH is rounded to one decimal place, so 6.87 becomes 6.9.
+                                ModulePublic.pH_data[i][j] = Convert.ToInt32(r.ReadSingle() * 10) / 10f;
                                 j += 1;
                             }
                         }
@@ -2470,8 +2469,8 @@ namespace Impedance
                     {
                         break;
                     }
-                    // The event table is indexed by the sample loop counter i. The marker position
-                    // comes from i as well, not from the event's own index.
+                    // Callers pass the event count as lLength, so i runs over the events and a
+                    // marker's position comes from its order i, not from the event's own index.
                     switch (ModulePublic.Event_array[i].event_id)
                     {
                         case 1006:
@@ -3601,6 +3600,10 @@ namespace Impedance
                             for (int j = 0; j <= ModulePublic.Impedance_channel_number - 1; j++)
                             {
                                 ModulePublic.ImpedanceReflux[] _reflux = ModulePublic.m_ImpedanceRefluxResult[j];
+                                if (_reflux == null)
+                                {
+                                    continue;
+                                }
                                 for (int k = 0; k < _reflux.Length; k++)
                                 {
                                     if (_reflux[k].istart >= m_ImpeRefl[i].istart && _reflux[k].istart < m_ImpeRefl[i].istart + m_ImpeRefl[i].ilength)
