@@ -42,9 +42,9 @@ namespace Impedance
             // Height of each channel band: 480 px and 12 channels give 480/11 ≈ 43.6 rows, and
             // channel i starts at row i*h. The length checks drop any rows past the buffer.
             double h = (float)(picHeight - iTimeHeight) / (iChanCount - 1);
-            // The first call paints everything. Later calls reuse this buffer at the size bytes
-            // had on that first call.
-            if (rgbValuesImpedance == null || rgbValuesImpedance.Length == 0)
+            // The first call paints everything. Later calls reuse this buffer while bytes keeps
+            // the same size.
+            if (rgbValuesImpedance == null || rgbValuesImpedance.Length == 0 || rgbValuesImpedance.Length != bytes)
             {
                 //显示数据第一次初始化换成
                 rgbValuesImpedance = new byte[bytes];
