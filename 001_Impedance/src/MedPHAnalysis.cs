@@ -382,7 +382,7 @@ namespace Impedance
             m_PHAcidity[4] = "合计反流百分比PH≤4.0 " + fd.ToString() + " " + fb.ToString() + " " + Convert.ToString(fenshu) + "%";
             // This is the same total percentage as fenshu but without the rounding below. It is
             // the value passed into the DeMeester scoring.
-            float fRefluxSum = (float)((possepine_3 + possepine_1) / (ipossepineLenth + icheckLenth) * 100);
+            float fRefluxSum = (ipossepineLenth + icheckLenth) == 0 ? 0 : (float)((possepine_3 + possepine_1) / (ipossepineLenth + icheckLenth) * 100);
             m_PHAcidity[5] = "反流周期数 " + UprightCircle.ToString() + " " + SupineCircle.ToString() + " " + Convert.ToString(UprightCircle + SupineCircle) + "次";
             float fRefluxCount = UprightCircle + SupineCircle;
             m_PHAcidity[6] = "长反流周期数(>5分钟) " + n1.ToString() + " " + n.ToString() + " " + Convert.ToString(n1 + n) + "次";
@@ -1659,8 +1659,7 @@ namespace Impedance
 
                 ModulePublic.tmpImpedanceReflux = null;
                 float fTmpValue = 0.0F;
-                // Each pass stores an episode and then jumps to its end. Note that istart, not i,
-                // is recorded as the start, and the running sum is never reset between passes.
+                // Each pass stores an episode starting at i and then jumps to its end.
                 for (long i = istart; i <= iend - 1; i++)
                 {
                     if (!(i < data.Length))
@@ -1668,7 +1667,9 @@ namespace Impedance
                         break;
                     }
                     float fAverageY = 0.0F;
-                    long j = istart;
+                    long j = i;
+                    bisTrue = true;
+                    fTmpValue = 0.0F;
 
                     if (j > data.Length)
                     {
@@ -1699,7 +1700,7 @@ namespace Impedance
                         }
                     }
 
-                    ModulePublic.tmpImpedanceReflux[ilenth].istart = istart;
+                    ModulePublic.tmpImpedanceReflux[ilenth].istart = i;
                     ModulePublic.tmpImpedanceReflux[ilenth].ilength = Convert.ToInt32((j - 1) - i);
                     ModulePublic.tmpImpedanceReflux[ilenth].bflag = true;
                     ModulePublic.tmpImpedanceReflux[ilenth].iRefluxType = 1;
@@ -2017,10 +2018,9 @@ namespace Impedance
                                 {
                                     j = j + 1;
                                     fAverageY = CStatistics.FindAverageY(data, i, (int)j, true);
-                                    // This extension stops at the first average above 1.5×
-                                    // baseline, which after a qualifying window is usually the
-                                    // next sample. Episodes are therefore about 3 s long.
-                                    if (fAverageY > fBaseline * 1.5)
+                                    // This extension stops when the average falls below 1.5×
+                                    // baseline.
+                                    if (fAverageY < fBaseline * 1.5)
                                     {
                                         bisTrue = false;
                                     }
@@ -2280,9 +2280,11 @@ namespace Impedance
                     for (long i2 = i; i2 <= tend[dr] + 3 * ModulePublic.Device_fz; i2++)
                     {
                         float fAverageY = 0.0F;
-                        // The average uses the fixed range i..tend on every pass, so either the
-                        // first pass succeeds or none do.
-                        fAverageY = CStatistics.FindAverageY(data, (int)i, (int)tend[dr], true);
+                        // The average covers the 3 s window that starts at i2, and the scan ends
+                        // where that window would be empty.
+                        long iWindowEnd = Math.Min(i2 + 3 * ModulePublic.Device_fz, i1);
+                        if (iWindowEnd <= i2) break;
+                        fAverageY = CStatistics.FindAverageY(data, (int)i2, (int)iWindowEnd, true);
                         if (fAverageY <= fBaselineValue * 0.5)
                         {
                             //'如果小于1/2基线值
@@ -2648,6 +2650,7 @@ namespace Impedance
             for (int dr = 0; dr < ModulePublic.Impedance_channel_number; dr++) {
                 // Each channel's candidates are sorted by start, so the range scans below take the
                 // earliest match.
+                if (ModulePublic.m_ImpedanceReflux[dr] == null) continue;
                 ModulePublic.m_ImpedanceReflux[dr] = ModulePublic.m_ImpedanceReflux[dr].ToList().OrderBy(t => t.istart).ToArray();
             }
             #region 先有远端的反流开始标注为反流阻抗
@@ -2802,9 +2805,10 @@ namespace Impedance
                                 long startPointer = lRefluxStart - badge;
                                 if (startPointer < 0) startPointer = 0;
                                 Array.Copy(ModulePublic.P_data[i2], startPointer, dFrontBaselineValue, 0, badge);
-                                // Array.Copy at lRefluxStart − 5 s is not clipped, so a reflux in
-                                // the first 5 seconds throws.
-                                Array.Copy(ModulePublic.P_data[i2], lRefluxStart - badge2, dBackBaselineValue, 0, badge2);
+                                // The 5 s window before lRefluxStart is clipped at the data start.
+                                long backPointer = lRefluxStart - badge2;
+                                if (backPointer < 0) backPointer = 0;
+                                Array.Copy(ModulePublic.P_data[i2], backPointer, dBackBaselineValue, 0, badge2);
 
                                 List<float> lstFrontBaselineValue = dFrontBaselineValue.ToList();
                                 List<float> lstBackBaselineValue = dBackBaselineValue.ToList();
@@ -2853,10 +2857,9 @@ namespace Impedance
                             int iRefluxType = ModulePublic.m_ImpedanceReflux[iChan][dr].iRefluxType;
                             for (int i2 = 0; i2 < ModulePublic.Impedance_channel_number; i2++)
                             {
-                                // This compares candidates by the same position dr on every
-                                // channel, not by the iIndex matches.
-                                if (dr >= ModulePublic.m_ImpedanceReflux[i2].Count() || (!ModulePublic.m_ImpedanceReflux[i2][dr].bflag || !ModulePublic.m_ImpedanceReflux[i2][dr].bShow)) continue;
-                                if (ModulePublic.m_ImpedanceReflux[i2][dr].iRefluxType != iRefluxType)
+                                // This compares the candidates matched on each channel (iIndex).
+                                if (iIndex[i2] < 0 || (!ModulePublic.m_ImpedanceReflux[i2][iIndex[i2]].bflag || !ModulePublic.m_ImpedanceReflux[i2][iIndex[i2]].bShow)) continue;
+                                if (ModulePublic.m_ImpedanceReflux[i2][iIndex[i2]].iRefluxType != iRefluxType)
                                 {
                                     iRefluxType = (int)ModulePublic.enumRefluxType.MainProximalRefluxAndDistalReflux;
                                 }
@@ -3000,10 +3003,11 @@ namespace Impedance
                         // A window counts only if it lies completely inside a supine span. The
                         // next one is 180000 samples later. Windows that fall outside keep the
                         // value 0, and NMBI skips them.
-                        iTestStar = iTestStar + 180000;
                         bisTrue[0] = true;
+                        break;
                     }
                 }
+                iTestStar = iTestStar + 180000;
             }
             if (bisTrue[0]==false) return "";
             fmean = NMBI(fmeanImp);
@@ -3395,7 +3399,7 @@ namespace Impedance
                 string szPSPW_ResultStr = Get_PSPWResult();
                 string tmpstr_01 = "未达到病理性酸反流。";
                 // This value is computed but not used.
-                double dRefluxCount_Total = Convert.ToDouble(szRefluxCount_SUM) * Convert.ToDouble(ModulePublic.iTime_sum_hour) / 24;
+                double dRefluxCount_Total = Convert.ToDouble(szRefluxCount_SUM) * 24 / Convert.ToDouble(ModulePublic.iTime_sum_hour);
                 if (ijudge > 0)
                 {
                     if (ijudge == 1)
@@ -3411,7 +3415,7 @@ namespace Impedance
                 string tmpstr_02 = "正常";
                 // Reflux counts are scaled to 24 hours by the monitored hours. The limit is ≥ 73
                 // for diagnostic code 0 and > 80 for code 1.
-                double dRefluxCount_RefluxSum = Convert.ToDouble(iRefluxCount_zhichashaoyu) * Convert.ToDouble(ModulePublic.iTime_sum_hour) / 24;
+                double dRefluxCount_RefluxSum = Convert.ToDouble(iRefluxCount_zhichashaoyu) * 24 / Convert.ToDouble(ModulePublic.iTime_sum_hour);
                 if (ModulePublic.iDiagnosticCode == 0 && dRefluxCount_RefluxSum >= 73 || ModulePublic.iDiagnosticCode == 1 && dRefluxCount_RefluxSum > 80)
                 {
                     tmpstr_02 = "大于正常";
