@@ -329,18 +329,18 @@ namespace Impedance
                             // carrying this description is the one opened.
                             ftstatus = FT_OpenByDescription(FT_Description, ModulFtd2XX.FT_OPEN_BY_DESCRIPTION, ref FT_Handle);
 
-                            // The line settings are applied right after the open and before its
-                            // status is checked, so they go to whatever FT_Handle holds at that
-                            // point.
-                            FT_SetBaudRate(FT_Handle, 115200);
-                            FT_SetDataCharacteristics(FT_Handle, ModuleEnums.FT_BITS.FT_BITS_8, ModuleEnums.FT_STOP.FT_STOP_BITS_1, ModuleEnums.FT_PARITY.FT_PARITY_NONE);
+                            // The line settings are applied only once the open has reported
+                            // FT_OK, so they go to the newly opened handle.
                             if (ftstatus == ModuleEnums.FT_STATUS.FT_OK)
                             {
+                                FT_SetBaudRate(FT_Handle, 115200);
+                                FT_SetDataCharacteristics(FT_Handle, ModuleEnums.FT_BITS.FT_BITS_8, ModuleEnums.FT_STOP.FT_STOP_BITS_1, ModuleEnums.FT_PARITY.FT_PARITY_NONE);
                                 // The index is recorded only when the open reported FT_OK.
                                 // Otherwise it keeps its earlier value, which starts at -1.
                                 FT_CurrentDevice_index = (int)i;
+                                return true;
                             }
-                            return true;
+                            return false;
                         }
                     }
 
