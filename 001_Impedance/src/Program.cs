@@ -42,9 +42,12 @@ namespace Impedance
             SkinManager.EnableFormSkins();
             BonusSkins.Register();
 
-            // The result is not used, so a second copy still starts normally.
+            // A second copy brings the running window to the front instead of starting.
             var instance = RunningInstance();
-            Application.Run(new loginForm());
+            if (instance == null)
+                Application.Run(new loginForm());
+            else
+                HandleRunningInstance(instance);
 
         }
         private static Process RunningInstance()
