@@ -55,7 +55,7 @@ namespace Impedance
                 int iWidth = this.bmpWidth;
                 float[] Z_Pressure_Data = new float[iHeight * iWidth + 1];
 
-                double divideLen = (double)iHeight / _chanNum;
+                double divideLen = (double)iHeight / (_chanNum - 1);
 
                 //在相邻通道之间线性插值，填充所有数据点
                 for (i = 0; i <= bmp.Width - 1; i++)
@@ -72,8 +72,8 @@ namespace Impedance
                         float firstValue = (float)(ModulePublic.P_data[j - 1][i] / 1000.0f);
 
                         // Each channel pair fills Math.Floor(divideLen) rows, where divideLen is
-                        // iHeight divided by _chanNum. Example: a height of 400 with 8 channels
-                        // fills 50 rows per pair, 7 pairs, so 350 rows; the rows below keep their
+                        // iHeight divided by _chanNum - 1. Example: a height of 400 with 8 channels
+                        // fills 57 rows per pair, 7 pairs, so 399 rows; any rows below keep their
                         // previous contents.
                         for (ii = 0; ii <= Convert.ToInt32(Math.Floor(divideLen) - 1); ii++)
                         {
@@ -118,10 +118,10 @@ namespace Impedance
                 // Lock the bitmap's bits.  
 
                 System.Drawing.Rectangle rect = new System.Drawing.Rectangle(0, 0, bmp.Width, bmp.Height);
-                // The lock uses the bitmap's own pixel format, while the copy assumes 3 bytes per
-                // pixel. Unlock runs only when the copy succeeds.
+                // The lock uses 24 bits per pixel, matching the 3 bytes per pixel of the buffer.
+                // Unlock runs only when the copy succeeds.
                 System.Drawing.Imaging.BitmapData bmpData = bmp.LockBits(rect,
-                    System.Drawing.Imaging.ImageLockMode.ReadWrite, bmp.PixelFormat);
+                    System.Drawing.Imaging.ImageLockMode.ReadWrite, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
 
                 // Get the address of the first line.
                 System.IntPtr ptr = bmpData.Scan0;
@@ -133,8 +133,12 @@ namespace Impedance
                 // length. The copy below writes exactly Width * Height * 3 bytes.
                 Array.Resize(ref rgbValues, bytes);
 
-                // Copy the RGB values back to the bitmap
-                System.Runtime.InteropServices.Marshal.Copy(rgbValues, 0, ptr, bytes);
+                // Copy the RGB values back to the bitmap, one row at a time at the locked stride.
+                int rowBytes = bmp.Width * 3;
+                for (int y = 0; y < bmp.Height; y++)
+                {
+                    System.Runtime.InteropServices.Marshal.Copy(rgbValues, y * rowBytes, new System.IntPtr(ptr.ToInt64() + (long)y * bmpData.Stride), rowBytes);
+                }
 
 
                 // Unlock the bits.
@@ -171,9 +175,9 @@ namespace Impedance
                 {
                     for (j = 0; j <= bmp.Height - 1; j++)
                     {
-                        // Flattens the array column by column, so index = i * Height + j.
+                        // Flattens the array row by row, so index = j * Width + i.
                         // GetCloudChange reads the same flat array as j * Width + L, row by row.
-                        p_CloudColor[i * bmp.Height + j] = pixPressureData[i, j];
+                        p_CloudColor[j * bmp.Width + i] = pixPressureData[i, j];
                     }
                 }
 
@@ -223,11 +227,10 @@ namespace Impedance
                     {
                         k = L * 3;
                         System.Drawing.Color _pColor = GetColor(p_CloudColor[j * bmp.Width + L]);
-                        // Every pixel gets the same three byte values. The colour looked up just
-                        // above is not written into the buffer.
-                        _byte[i + k] = 255;
-                        _byte[i + k + 1] = 0;
-                        _byte[i + k + 2] = 0;
+                        // The colour looked up just above is written in blue, green, red order.
+                        _byte[i + k] = _pColor.B;
+                        _byte[i + k + 1] = _pColor.G;
+                        _byte[i + k + 2] = _pColor.R;
                     }
                 }
             }
