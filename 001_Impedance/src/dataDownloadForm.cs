@@ -251,11 +251,14 @@ namespace Impedance
             }
             catch (Exception)
             {
-                tmDown.Enabled = false;
-                running = false;
-                CommonHelper.ShowMessage("数据下载失败，请重新连接设备后，再进行下载操作；如果还是下载失败，请联系系统管理员!", "信息提示");
-                runThreadClose(runThread);
-                this.Close();
+                this.BeginInvoke(new MethodInvoker(delegate
+                {
+                    tmDown.Enabled = false;
+                    running = false;
+                    CommonHelper.ShowMessage("数据下载失败，请重新连接设备后，再进行下载操作；如果还是下载失败，请联系系统管理员!", "信息提示");
+                    runThreadClose(runThread);
+                    this.Close();
+                }));
             }
         }
 
@@ -558,9 +561,9 @@ namespace Impedance
                 //成功时候的操作
                 ModulePublic.bDownload = true;                //设置是否为下载的数据属性
                 Model.StudyEntity model = new Model.StudyEntity() { PatientCode = ModulePublic.current_patient.ID, OperateCode = newStudyID.ToString(), OperateType = "24ph监测", DataPath = currentPath, DoctorName = ModulePublic.DoctorName, OptionName = ModulePublic.OptionName , OperateDate = System.DateTime.Now.ToString("yyyy-MM-dd"), StartTime = ModulePublic.Start_time.ToString(), Analysis="否", Print="否"};
-                // The result of AddStudy is not checked; success depends only on the file write.
+                // Success needs both the file write and a study record added by AddStudy.
                 int isAdd = studyBusiness.AddStudy(model);
-                return true;  //存储成功
+                return isAdd > 0;  //存储成功
             }
             else
             {
