@@ -47,12 +47,12 @@ namespace Impedance
             }
             RichTextBox1.Text = str;
             // Fields are read back to back from offset 0 in table order, with k as the running
-            // offset. The table spans 1084 bytes, so inData needs at least that many or the
-            // indexing throws.
-            for (var i = 0; i <= 27; i++)
+            // offset. The table spans 1084 bytes; if inData is shorter, reading stops at its end
+            // and the remaining fields are left out.
+            for (var i = 0; i <= 27 && k < inData.Length; i++)
             {
                 str = "";
-                for (var j = 0; j <= _DeviceInfo[i]._len - 1; j++)
+                for (var j = 0; j <= _DeviceInfo[i]._len - 1 && k < inData.Length; j++)
                 {
                     // k is a byte offset, not a field index. Offsets 12–27 fall inside the 32-byte
                     // device number, so those 16 bytes print as characters and its other bytes as
