@@ -429,7 +429,7 @@ namespace Impedance
 						// For SSI, a day of "2" adds 86400000 ms, so the entered time counts as
 						// part of the second recording day before it is checked against the first
 						// and last data_time values.
-						if (szDay1 == "2") {
+						if (RecordDayOf(szDay1) == 2) {
 							ODT1 = System.Convert.ToInt64(ODT1 + lTmpDay);
 						}
 						if (ODT1 < ModulePublic.data_time[0] || ODT1 > ModulePublic.data_time[ModulePublic.data_time.Length - 1]) {
@@ -441,7 +441,7 @@ namespace Impedance
 					long ODT2 = 0;
 					if (MaskedTextBox2.Enabled) {
 						ODT2 = ConvertTimeToMinllionSecond(szTime1);
-						if (szDay2 == "2") {
+						if (RecordDayOf(szDay2) == 2) {
 							ODT2 = System.Convert.ToInt64(ODT2 + lTmpDay);
 						}
 						if (ODT2 < ModulePublic.data_time[0] || ODT2 > ModulePublic.data_time[ModulePublic.data_time.Length - 1]) {
@@ -668,7 +668,7 @@ namespace Impedance
 					for (int ii = 0; ii <= gridView2.RowCount - 1; ii++)
 					{
 						bflag = false;
-						iday = System.Convert.ToInt32(DateConvertIntoDay(eventLogEntityModels[ii].Day_index));
+						iday = RecordDayOf(eventLogEntityModels[ii].Day_index);
 						if (iday == 0) {
 							System.Windows.Forms.MessageBox.Show("日期格式不对,保存异常");
 							return;
@@ -715,12 +715,14 @@ namespace Impedance
 					save_success = true;
 					// Event_array is replaced only after CheckEvents reports no problems.
 					ModulePublic.Event_array = EvtArr;
+					this.event_array_bak = EvtArr;
 					System.Windows.Forms.MessageBox.Show("日志保存成功");
 				}
 
 			}
-			catch
+			catch (Exception ex)
 			{
+				MessageBox.Show(ex.Message.ToString(), "信息提示");
 			}
 		}
 		private string ConvertoEventMedKinetic_array_Index(string stime)
@@ -988,6 +990,19 @@ namespace Impedance
 			{
 				return "0";
 			}
+		}
+
+		private int RecordDayOf(string szDay)
+		{
+			int iDay;
+			if (int.TryParse(szDay, out iDay)) {
+				return iDay;
+			}
+			DateTime dt;
+			if (DateTime.TryParse(szDay, out dt)) {
+				return (dt.Date - ComboBox1.MinDate.Date).Days + 1;
+			}
+			return 0;
 		}
 
 	}
