@@ -98,8 +98,8 @@ public class frmAdjustOhms : DevExpress.XtraEditors.XtraForm
         }
         // Setting Checked raises CheckedChanged, so a saved auto-adjust state at once recomputes
         // the limits from the data and disables the manual controls.
-        this.ckbAutoAdjust.Checked = ModulePublic.bAutoAdjust;
         this.ckbAllChanel.Checked = ModulePublic.bAllChannle;
+        this.ckbAutoAdjust.Checked = ModulePublic.bAutoAdjust;
         this.Label3.Text = TrackBar1.Value.ToString();
         this.Label4.Text = TrackBar2.Value.ToString();
     }
@@ -288,7 +288,7 @@ public class frmAdjustOhms : DevExpress.XtraEditors.XtraForm
     }
     private void btn3000_Click(object sender, EventArgs e)
     {
-        if (!ckbAutoAdjust.Checked)
+        if (!ckbAutoAdjust.Checked && n < ModulePublic.Impedance_channel_number)
         {
             // Setting Value in code does not raise Scroll, so the handler is called directly to
             // store the limit. The minimum is then forced to 0.
@@ -301,7 +301,7 @@ public class frmAdjustOhms : DevExpress.XtraEditors.XtraForm
 
     private void btn5000_Click(object sender, EventArgs e)
     {
-        if (!ckbAutoAdjust.Checked)
+        if (!ckbAutoAdjust.Checked && n < ModulePublic.Impedance_channel_number)
         {
             TrackBar1.Value = 5000;
             TrackBar1_Scroll(null, null);
