@@ -581,6 +581,7 @@ namespace Impedance
                 progressForm.Close();
                 ((Excel._Workbook)workbook).SaveAs(System.Windows.Forms.Application.StartupPath + "\\原始信号数据.xls", Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Excel.XlSaveAsAccessMode.xlExclusive, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing);
                 ((Excel._Workbook)workbook).Close(Type.Missing, Type.Missing, Type.Missing);
+                excel.Quit();
 
                 try
                 {
@@ -598,6 +599,10 @@ namespace Impedance
             }
             catch (Exception ex)
             {
+                if (excel != null)
+                {
+                    try { excel.DisplayAlerts = false; excel.Quit(); } catch (Exception) { }
+                }
                 CommonHelper.ShowMessage("导出错误：" + ex.Message, "信息提示");
             }
         }

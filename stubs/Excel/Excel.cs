@@ -16,8 +16,11 @@ namespace Microsoft.Office.Interop.Excel
     public class Application
     {
         public bool Visible { get; set; }
+        public bool DisplayAlerts { get; set; }
         public Workbooks Workbooks { get; }
         public Application() { Workbooks = new Workbooks(this); }
+        // A hidden instance holds no window, so there is nothing to close.
+        public void Quit() { }
     }
 
     public class Workbooks
