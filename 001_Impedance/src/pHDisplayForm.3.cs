@@ -160,11 +160,12 @@ namespace Impedance
                 ModulePublic.r_dataStart = (int)(ModulePublic.Impedance_data_length - rate * dn_fhs_data_length);
                 if (ModulePublic.r_dataStart < 0) ModulePublic.r_dataStart = 0;
                 r_start = ModulePublic.r_dataStart;
+                ka = r_start;
             }
 
 
             float[] datavalue = new float[ModulePublic.Impedance_channel_number + ModulePublic.pH_channel_number];
-            int selectpos = Convert.ToInt32(reticle_x - 100);
+            int selectpos = Convert.ToInt32((reticle_x - 100) / displayRate);
             int tempenindex = 0;
             int tempstartindex = (int)ka;
             for (int i = 0; i < (int)dn_fhs_data_length; i++)
@@ -435,7 +436,7 @@ namespace Impedance
             {
                 // The second cursor sits iSwallowRange seconds to the right, converted to pixels
                 // through samples per second divided by samples per pixel.
-                int iCursorX = (int)(ModulePublic.iSwallowRange * ModulePublic.Impedance_fz / rate);
+                int iCursorX = (int)(ModulePublic.iSwallowRange * ModulePublic.Impedance_fz * displayRate / rate);
                 gg.FillRectangle(bSelectBrush, new Rectangle(Convert.ToInt32(reticle_x + iCursorX), Convert.ToInt32(reticle_y), Convert.ToInt32(reticle_width), Convert.ToInt32(reticle_high - 2)));
             }
 
@@ -477,7 +478,7 @@ namespace Impedance
             }
 
             // Convert the cursor pixel to a sample index. The plot area starts at x = 100.
-            data_index = (long)(r_start + ((reticle_x - 100f)) * rate);
+            data_index = (long)(r_start + ((reticle_x - 100f)) * rate / displayRate);
             display_currentValue(data_index, datavalue, gg);
 
             if (ModulePublic.Invalid_data != null)
@@ -498,9 +499,9 @@ namespace Impedance
                             int _i2 = ((i_inInd + 1) * ModulePublic.Impedance_fz);
                             for (int _i3 = _i0; _i3 < _i2; _i3++)
                             {
-                                if (_i3 >= _i1 && _i3 <= _i1 + rate * disp_width)
+                                if (_i3 >= _i1 && _i3 <= _i1 + rate * disp_width / displayRate)
                                 {
-                                    int _X = (int)((_i3 - _i1) / rate) + 100;
+                                    int _X = (int)((_i3 - _i1) * displayRate / rate) + 100;
                                     // Several samples can map to the same pixel, so each column is
                                     // shaded only once to avoid stacking the translucent gray.
                                     if (iList1.Where(t => t == _X).Count() == 0)
