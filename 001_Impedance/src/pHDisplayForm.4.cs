@@ -87,8 +87,8 @@ namespace Impedance
                         m4 = (Convert.ToInt32((showend - start_index) / X_Value) + 100);
                         // With more samples than pixels, step one pixel per X_Value samples;
                         // otherwise step one sample at a time and spread samples by
-                        // disp_width/fdisplayDatalength pixels. X_Value is overwritten to 1 here
-                        // and stays 1 for later episodes and channels.
+                        // disp_width/fdisplayDatalength pixels. X_Value keeps its samples-per-pixel
+                        // value for pixel positions.
                         if (fdisplayDatalength > disp_width)
                         {
                             fmovelength = 1f;
@@ -96,7 +96,6 @@ namespace Impedance
                         else
                         {
                             fmovelength = (float)((double)disp_width / (double)fdisplayDatalength);
-                            X_Value = 1;
                         }
                         for (int k = 0; k <= n - 1; k++)
                         {
@@ -132,7 +131,7 @@ namespace Impedance
                                 // and gets no polygon.
                                 if (showstart != 0 && showend != 0)
                                 {
-                                    for (double temp_k = showstart; (temp_k <= showend) && (temp_k < ModulePublic.P_data[jj].Length); temp_k += X_Value)
+                                    for (double temp_k = showstart; (temp_k <= showend) && (temp_k < ModulePublic.P_data[jj].Length); temp_k += Math.Max(X_Value, 1))
                                     {
                                         // Stop once x passes the right edge of the plot (width
                                         // plus the 100-pixel margin).
@@ -513,9 +512,9 @@ namespace Impedance
                             end2 = System.Convert.ToInt32(x_fpix * (double)ModulePublic.Event_array[i].index * (double)ModulePublic.Impedance_fz);
                             if (start2 > 0)
                             {
-                                // The rectangle arguments here are passed as right and bottom
-                                // coordinates where Rectangle expects width and height.
-                                gg.FillRectangle(new SolidBrush(ModulePublic.clrColor[1]), new Rectangle(Convert.ToInt32(start2 - x_start), System.Convert.ToInt32((iWave_h - 1) - draw_evert * 2), Convert.ToInt32(end2 - x_start), System.Convert.ToInt32((iWave_h - 1) - draw_evert - 2)));
+                                // The bar spans from start2 to end2 in the second row from the
+                                // bottom.
+                                gg.FillRectangle(new SolidBrush(ModulePublic.clrColor[1]), new Rectangle(Convert.ToInt32(start2 - x_start), System.Convert.ToInt32((iWave_h - 1) - draw_evert * 2), (end2 - start2), (draw_evert - 2)));
                                 start2 = 0;
                             }
                             break;
