@@ -293,7 +293,7 @@ namespace Impedance
                     float iValideAnalysisTime = ModulePublic.fValidAnalysisAllTimes * 3600 * ModulePublic.Impedance_fz;
                     // Each flagged invalid second removes Impedance_fz samples from the usable
                     // length.
-                    int iInvalidTime = ModulePublic.Invalid_data.Where(t => t == true).Count() * ModulePublic.Impedance_fz;
+                    int iInvalidTime = ModulePublic.Invalid_data == null ? 0 : ModulePublic.Invalid_data.Where(t => t == true).Count() * ModulePublic.Impedance_fz;
                     if ((ModulePublic.Impedance_data_length - iInvalidTime) < iValideAnalysisTime)
                     {
                         clsCloud.progressBarAnalysisValue = 1000;
@@ -958,18 +958,17 @@ namespace Impedance
         {
             Stream myStream = null;
             // Opened files are saved to their own path, and other data goes under the phfiles
-            // folder. OpenOrCreate does not truncate, so a shorter write leaves old trailing
-            // bytes.
+            // folder. Create truncates an existing file, so no old trailing bytes remain.
             string sfileName = isOpenFile ? ModulePublic.Open_datapath : Application.StartupPath + "\\phfiles\\" + ModulePublic.Open_datapath;
 
             if (ModulePublic.szDataVersion == "SolmeNo Inc")
             {
-                myStream = System.IO.File.Open(sfileName, System.IO.FileMode.OpenOrCreate);
+                myStream = System.IO.File.Open(sfileName, System.IO.FileMode.Create);
                 clsClass1.SolmenoWrite_DataV14(ModulePublic.CurrentlyFileOptionTime, "", "SaveAs", myStream);
             }
             else if (ModulePublic.szDataVersion == "SSI")
             {
-                myStream = System.IO.File.Open(sfileName, System.IO.FileMode.OpenOrCreate);
+                myStream = System.IO.File.Open(sfileName, System.IO.FileMode.Create);
                 clsClass1.SaveAs_SSIdata(myStream);
             }
         }
