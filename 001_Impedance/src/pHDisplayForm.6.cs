@@ -468,44 +468,45 @@ namespace Impedance
                     }
 
                     //计算反流占比
+                    int iPrevChannel = System.Math.Max(ModulePublic.Impedance_channel_number - 2, 0);
                     for (int i = 0; i <= ModulePublic.Impedance_channel_number - 1; i++)
                     {
                         // Shares are relative to the larger count of the last two impedance
                         // channels, not to the row total, so a channel can exceed 100. Example:
                         // counts of 6 and 8 in the last two channels make a channel with 4 show
-                        // 4*100/8 = 50. This reads index channel_number-2, so fewer than two
-                        // impedance channels throws out of range.
-                        if (iRefluxData[ModulePublic.Impedance_channel_number - 1, 2] > 0 || iRefluxData[ModulePublic.Impedance_channel_number - 2, 2] > 0)
-                            iRefluxData[i, 3] = iRefluxData[i, 2] * 100 / System.Math.Max(iRefluxData[ModulePublic.Impedance_channel_number - 1, 2], iRefluxData[ModulePublic.Impedance_channel_number - 2, 2]);
+                        // 4*100/8 = 50. With a single impedance channel, that channel is used
+                        // as its own reference.
+                        if (iRefluxData[ModulePublic.Impedance_channel_number - 1, 2] > 0 || iRefluxData[iPrevChannel, 2] > 0)
+                            iRefluxData[i, 3] = iRefluxData[i, 2] * 100 / System.Math.Max(iRefluxData[ModulePublic.Impedance_channel_number - 1, 2], iRefluxData[iPrevChannel, 2]);
                         else
                             iRefluxData[i, 3] = 0;
-                        if (iRefluxData[ModulePublic.Impedance_channel_number - 1, 4] > 0 || iRefluxData[ModulePublic.Impedance_channel_number - 2, 4] > 0)
-                            iRefluxData[i, 5] = iRefluxData[i, 4] * 100 / System.Math.Max(iRefluxData[ModulePublic.Impedance_channel_number - 1, 4], iRefluxData[ModulePublic.Impedance_channel_number - 2, 4]);
+                        if (iRefluxData[ModulePublic.Impedance_channel_number - 1, 4] > 0 || iRefluxData[iPrevChannel, 4] > 0)
+                            iRefluxData[i, 5] = iRefluxData[i, 4] * 100 / System.Math.Max(iRefluxData[ModulePublic.Impedance_channel_number - 1, 4], iRefluxData[iPrevChannel, 4]);
                         else
                             iRefluxData[i, 5] = 0;
-                        if (iRefluxData[ModulePublic.Impedance_channel_number - 1, 6] > 0 || iRefluxData[ModulePublic.Impedance_channel_number - 2, 6] > 0)
-                            iRefluxData[i, 7] = iRefluxData[i, 6] * 100 / System.Math.Max(iRefluxData[ModulePublic.Impedance_channel_number - 1, 6], iRefluxData[ModulePublic.Impedance_channel_number - 2, 6]);
+                        if (iRefluxData[ModulePublic.Impedance_channel_number - 1, 6] > 0 || iRefluxData[iPrevChannel, 6] > 0)
+                            iRefluxData[i, 7] = iRefluxData[i, 6] * 100 / System.Math.Max(iRefluxData[ModulePublic.Impedance_channel_number - 1, 6], iRefluxData[iPrevChannel, 6]);
                         else
                             iRefluxData[i, 7] = 0;
-                        if (iRefluxData[ModulePublic.Impedance_channel_number - 1, 8] > 0 || iRefluxData[ModulePublic.Impedance_channel_number - 2, 8] > 0)
-                            iRefluxData[i, 9] = iRefluxData[i, 8] * 100 / System.Math.Max(iRefluxData[ModulePublic.Impedance_channel_number - 1, 8], iRefluxData[ModulePublic.Impedance_channel_number - 2, 8]);
+                        if (iRefluxData[ModulePublic.Impedance_channel_number - 1, 8] > 0 || iRefluxData[iPrevChannel, 8] > 0)
+                            iRefluxData[i, 9] = iRefluxData[i, 8] * 100 / System.Math.Max(iRefluxData[ModulePublic.Impedance_channel_number - 1, 8], iRefluxData[iPrevChannel, 8]);
                         else
                             iRefluxData[i, 9] = 0;
 
-                        if (iRefluxData2[ModulePublic.Impedance_channel_number - 1, 2] > 0 || iRefluxData2[ModulePublic.Impedance_channel_number - 2, 2] > 0)
-                            iRefluxData2[i, 3] = iRefluxData2[i, 2] * 100 / System.Math.Max(iRefluxData2[ModulePublic.Impedance_channel_number - 1, 2], iRefluxData2[ModulePublic.Impedance_channel_number - 2, 2]);
+                        if (iRefluxData2[ModulePublic.Impedance_channel_number - 1, 2] > 0 || iRefluxData2[iPrevChannel, 2] > 0)
+                            iRefluxData2[i, 3] = iRefluxData2[i, 2] * 100 / System.Math.Max(iRefluxData2[ModulePublic.Impedance_channel_number - 1, 2], iRefluxData2[iPrevChannel, 2]);
                         else
                             iRefluxData2[i, 3] = 0;
-                        if (iRefluxData2[ModulePublic.Impedance_channel_number - 1, 4] > 0 || iRefluxData2[ModulePublic.Impedance_channel_number - 2, 4] > 0)
-                            iRefluxData2[i, 5] = iRefluxData2[i, 4] * 100 / System.Math.Max(iRefluxData2[ModulePublic.Impedance_channel_number - 1, 4], iRefluxData2[ModulePublic.Impedance_channel_number - 2, 4]);
+                        if (iRefluxData2[ModulePublic.Impedance_channel_number - 1, 4] > 0 || iRefluxData2[iPrevChannel, 4] > 0)
+                            iRefluxData2[i, 5] = iRefluxData2[i, 4] * 100 / System.Math.Max(iRefluxData2[ModulePublic.Impedance_channel_number - 1, 4], iRefluxData2[iPrevChannel, 4]);
                         else
                             iRefluxData2[i, 5] = 0;
-                        if (iRefluxData2[ModulePublic.Impedance_channel_number - 1, 6] > 0 || iRefluxData2[ModulePublic.Impedance_channel_number - 2, 6] > 0)
-                            iRefluxData2[i, 7] = iRefluxData2[i, 6] * 100 / System.Math.Max(iRefluxData2[ModulePublic.Impedance_channel_number - 1, 6], iRefluxData2[ModulePublic.Impedance_channel_number - 2, 6]);
+                        if (iRefluxData2[ModulePublic.Impedance_channel_number - 1, 6] > 0 || iRefluxData2[iPrevChannel, 6] > 0)
+                            iRefluxData2[i, 7] = iRefluxData2[i, 6] * 100 / System.Math.Max(iRefluxData2[ModulePublic.Impedance_channel_number - 1, 6], iRefluxData2[iPrevChannel, 6]);
                         else
                             iRefluxData2[i, 7] = 0;
-                        if (iRefluxData2[ModulePublic.Impedance_channel_number - 1, 8] > 0 || iRefluxData2[ModulePublic.Impedance_channel_number - 2, 8] > 0)
-                            iRefluxData2[i, 9] = iRefluxData2[i, 8] * 100 / System.Math.Max(iRefluxData2[ModulePublic.Impedance_channel_number - 1, 8], iRefluxData2[ModulePublic.Impedance_channel_number - 2, 8]);
+                        if (iRefluxData2[ModulePublic.Impedance_channel_number - 1, 8] > 0 || iRefluxData2[iPrevChannel, 8] > 0)
+                            iRefluxData2[i, 9] = iRefluxData2[i, 8] * 100 / System.Math.Max(iRefluxData2[ModulePublic.Impedance_channel_number - 1, 8], iRefluxData2[iPrevChannel, 8]);
                         else
                             iRefluxData2[i, 9] = 0;
                     }
