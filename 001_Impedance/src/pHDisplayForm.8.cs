@@ -69,9 +69,9 @@ namespace Impedance
 				ModulePublic.current_patient.ID = ModulePublic.p_PatientID;
 				ModulePublic.current_patient.PatientName = dt.Rows[0]["病人名称"].ToString();
 				ModulePublic.current_patient.Gender = dt.Rows[0]["性别"].ToString();
-				// A DBNull cell is not null, so a DBNull age reaches Convert.ToInt32 with an empty
-				// string, which throws.
-				if (dt.Rows[0]["年龄"] != null) {
+				// A DBNull cell is not null, so an age whose text is empty is skipped before it
+				// reaches Convert.ToInt32.
+				if (dt.Rows[0]["年龄"] != null && !string.IsNullOrEmpty(dt.Rows[0]["年龄"].ToString())) {
 					ModulePublic.current_patient.Age = Convert.ToInt32(dt.Rows[0]["年龄"].ToString());
 				}
 				ModulePublic.current_patient.p_high = dt.Rows[0]["身高"].ToString();
