@@ -986,7 +986,7 @@ namespace Impedance
 			// barButtonItem6
 			// 
 			barButtonItem6.Caption = "查看设备信息(&L)";
-			barButtonItem6.Id = r_right;
+			barButtonItem6.Id = 50;
 			barButtonItem6.Name = "barButtonItem6";
 			// 
 			// barmenuSystem
