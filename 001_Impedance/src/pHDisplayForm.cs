@@ -384,6 +384,10 @@ namespace Impedance
             this.KeyPreview = true;
             btnShowMode.Visibility = DevExpress.XtraBars.BarItemVisibility.Always;
             initData();
+            if (ModulePublic.pH_data[0] == null)
+            {
+                return;
+            }
             // The cloud buffer is sized from the impedance channel count set during initData, so
             // it must be allocated after initData; with zero impedance channels it has zero rows.
             ClsShowCloundImage.show_BufferImpedance = new float[ModulePublic.Impedance_channel_number, disp_width];
