@@ -532,7 +532,7 @@ namespace Impedance
                     // for the distal pH sensor, with a connecting line.
                     if (!ModulePublic.bPHRemote)
                     {
-                        sfx2 = (int)rect_x + 5;
+                        int line_x = (int)rect_x + 5;
                         sfT = rects[rects.Length - 1].Top + rects[rects.Length - 1].Height;
                         var pot_y2 = sfT + (int)ratio * 2 + 20 - 5;
 
@@ -542,7 +542,7 @@ namespace Impedance
                         g.DrawLine(new Pen(Color.Black, 1.0F), rect_x + 5, (int)(pot_y2 + 10), rect_x + 5, (int)(pot_y2 + 30));
 
                         pot_y2 = sfT + (int)ratio * 2;
-                        g.DrawLine(new Pen(Color.Black, 1.0f), sfx2, sfT, sfx2, pot_y2);
+                        g.DrawLine(new Pen(Color.Black, 1.0f), line_x, sfT, line_x, pot_y2);
                     }
 
                     if (sToolDisplay.bImpedanceLine)
@@ -598,7 +598,7 @@ namespace Impedance
                         // The 25 px bar width covers pH 0–11, so a reading of 5.5 fills about 12
                         // px.
                         Single x_width = (x2 - x) / 11f;
-                        var z_n = float.Parse(ModulePublic.BRect[j].txt);
+                        var z_n = float.Parse(ModulePublic.BRect[ModulePublic.MedPICatheter.PNumber - 1 - j].txt);
                         var x_m = x + x_width * z_n;
 
                         g.DrawLine(new Pen(color, 1.0f), x, y, System.Convert.ToInt32(x_m), y);
@@ -621,7 +621,7 @@ namespace Impedance
         private void InputPicture_Click(object sender, EventArgs e)
         {
             // Markers are only inserted once a reflux analysis exists. m_ImpedanceReflux is sized
-            // for six channels, but its inner arrays are not created here.
+            // for six channels, and a channel's inner array is created when a marker is inserted.
             if (!ModulePublic.bRefluxState)
             {
                 CommonHelper.ShowMessage("还未进行反酸分析", "信息提示");
@@ -657,10 +657,14 @@ namespace Impedance
                     y2 = chan_h * (j + 1);
                     if (mousedown_y1 >= y1 & mousedown_y1 <= y2)     //在选择区域里
                     {
+                        if (ModulePublic.m_ImpedanceReflux[j] == null)
+                        {
+                            ModulePublic.m_ImpedanceReflux[j] = new ModulePublic.ImpedanceReflux[0];
+                        }
                         n = ModulePublic.m_ImpedanceReflux[j].Length;
-                        // bInsert becomes true only when the channel already has markers and none
-                        // starts at the same sample. A channel with no markers therefore gets
-                        // nothing inserted.
+                        // bInsert stays true unless a marker in the channel already starts at the
+                        // same sample. A channel with no markers therefore gets the new one.
+                        bInsert = true;
                         for (int k = 0; k <= n - 1; k++)
                         {
                             // The pixel position is converted to a sample index: (x - 100) * sn +
