@@ -26,7 +26,7 @@ namespace ImpedanceBusiness
         {
             string strSql = @"CREATE TABLE userinfo(ID AUTOINCREMENT,userName TEXT(50),[passWord] TEXT(100),phoneNumber TEXT(50),realName TEXT(50),gender TEXT(10),birthday TEXT(10),remark TEXT(200),CONSTRAINT userinfo_PK PRIMARY KEY(ID));";
             int res = OleHelper.ExecuteCommand(strSql);
-            if (res > 0)//表示创建成功
+            if (res > 0 || ExistsUserTable())//表示创建成功
             {
                 return true;
             }
@@ -48,7 +48,7 @@ namespace ImpedanceBusiness
         {
             string strSql = @"CREATE TABLE loginfo(ID AUTOINCREMENT,userID INT,dateLog DATETIME,remark TEXT(200),CONSTRAINT userinfo_PK PRIMARY KEY(ID));";
             int res = OleHelper.ExecuteCommand(strSql);
-            if (res > 0)//表示创建成功
+            if (res > 0 || ExistsLogTable())//表示创建成功
             {
                 return true;
             }
