@@ -635,8 +635,8 @@ namespace Impedance
             float y2 = 0;
             int n = 0;
             // sn is data samples per screen pixel. For example, 36000 displayed samples over 720
-            // px gives 50.
-            int sn = Convert.ToInt32((double)fdisplayDatalength / disp_width);
+            // px gives 50, and 360 samples over 720 px (zoomed in) gives 0.5.
+            double sn = (double)fdisplayDatalength / disp_width;
             bool bInsert = false;
             if (ShowMessage("确定要手动插入分析标记吗", "插入", MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
             {
@@ -669,7 +669,7 @@ namespace Impedance
                         {
                             // The pixel position is converted to a sample index: (x - 100) * sn +
                             // presentIndex. The 100 px offset is the left margin of the wave area.
-                            if ((ModulePublic.text2 - 100) * sn + presentIndex == ModulePublic.m_ImpedanceReflux[j][k].istart)
+                            if ((long)((ModulePublic.text2 - 100) * sn) + presentIndex == ModulePublic.m_ImpedanceReflux[j][k].istart)
                             {
                                 ShowMessage("不能在同一起始点插入标记");
                                 bInsert = false;
@@ -687,7 +687,7 @@ namespace Impedance
                             // The array grows by one element, and the new marker is written into
                             // that last slot.
                             Array.Resize(ref ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext], ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext].Length - 1 + 1 + 1);
-                            ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext][ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext].Length - 1].istart = (long)(ModulePublic.text2 - 100) * sn + presentIndex;
+                            ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext][ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext].Length - 1].istart = (long)((ModulePublic.text2 - 100) * sn) + presentIndex;
                             ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext][ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext].Length - 1].bflag = true;
                             // iRefluxType 1 marks a manually inserted marker.
                             ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext][ModulePublic.m_ImpedanceReflux[ModulePublic.comboboxtext].Length - 1].iRefluxType = 1;    //表示插入的标记
