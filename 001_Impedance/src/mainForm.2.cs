@@ -89,9 +89,9 @@ namespace Impedance
 				ModulePublic.current_patient.ID = ModulePublic.p_PatientID;
 				ModulePublic.current_patient.PatientName = dt.Rows[0]["病人名称"].ToString();
 				ModulePublic.current_patient.Gender = dt.Rows[0]["性别"].ToString();
-				// The same DBNull rule applies to this check. An empty age cell reaches
-				// Convert.ToInt32("") and throws there.
-				if (dt.Rows[0]["年龄"] != null)
+				// The same DBNull rule applies to this check, so an age whose text is empty is
+				// skipped before it reaches Convert.ToInt32.
+				if (dt.Rows[0]["年龄"] != null && !string.IsNullOrEmpty(dt.Rows[0]["年龄"].ToString()))
 				{
 					ModulePublic.current_patient.Age = Convert.ToInt32(dt.Rows[0]["年龄"].ToString());
 				}
