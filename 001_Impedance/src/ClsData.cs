@@ -3582,7 +3582,7 @@ namespace Impedance
                             {
                                 // The replacement is written back into the shared result array,
                                 // not a copy.
-                                m_ImpeRefl[i] = ModulePublic.m_ImpedanceRefluxResult[ModulePublic.Impedance_channel_number - 2][i];
+                                m_ImpeRefl[i] = ModulePublic.m_ImpedanceRefluxResult[System.Math.Max(ModulePublic.Impedance_channel_number - 2, 0)][i];
                             }
                             ModulePublic.analysisResult[i].iNumber = i + 1;
                             // tTime is in milliseconds, so it is divided by 1000, and sample
