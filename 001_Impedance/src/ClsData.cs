@@ -59,9 +59,9 @@ namespace Impedance
                     return false;
                 }
 
-                // OpenOrCreate does not truncate. If the new content is shorter than an existing
-                // file, the old trailing bytes stay after the "Finished End" marker.
-                w = new System.IO.BinaryWriter(System.IO.File.Open(System.Windows.Forms.Application.StartupPath + "\\phfiles\\" + file_name, System.IO.FileMode.OpenOrCreate));
+                // Create truncates an existing file, so no old trailing bytes stay after the
+                // "Finished End" marker.
+                w = new System.IO.BinaryWriter(System.IO.File.Open(System.Windows.Forms.Application.StartupPath + "\\phfiles\\" + file_name, System.IO.FileMode.Create));
             }
             
             try

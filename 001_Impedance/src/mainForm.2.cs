@@ -867,11 +867,10 @@ namespace Impedance
                             
                             ModulePublic.current_patient.studyId = drview.Row["操作编号"].ToString();
                             // The new file name is the study id followed by the patient name, e.g.
-                            // study "102" for a patient named "Li" gives "102Li.phm". OpenOrCreate
-                            // does not truncate, so writing over a longer existing file can leave
-                            // its old tail.
+                            // study "102" for a patient named "Li" gives "102Li.phm". Create
+                            // truncates an existing file, so no old tail remains.
                             string fileName = ModulePublic.current_patient.studyId.ToString() + ModulePublic.current_patient.PatientName + ".phm";
-                            FileStream phfs = System.IO.File.Open(Application.StartupPath + "\\phfiles\\" + fileName, FileMode.OpenOrCreate);
+                            FileStream phfs = System.IO.File.Open(Application.StartupPath + "\\phfiles\\" + fileName, FileMode.Create);
                             clsData.SolmenoWrite_DataV14(ModulePublic.CurrentlyFileOptionTime, "", "SaveAs", phfs);
                             return fileName;
                         }

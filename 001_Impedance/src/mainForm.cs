@@ -811,7 +811,7 @@ namespace Impedance
                                 frm.ShowDialog();
                                 // 事件保存后写回数据文件
                                 if (frm.save_success)
-                                    clsData.SolmenoWrite_DataV14(ModulePublic.CurrentlyFileOptionTime, "", "SaveAs", File.Open(strPath, FileMode.OpenOrCreate));
+                                    clsData.SolmenoWrite_DataV14(ModulePublic.CurrentlyFileOptionTime, "", "SaveAs", File.Open(strPath, FileMode.Create));
                             }
                             else
                             {
