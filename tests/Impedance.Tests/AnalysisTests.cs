@@ -141,6 +141,16 @@ namespace Impedance.Tests
         }
 
         [Fact]
+        public void ShortRecordingIsJudgedByItsRatePerDay()
+        {
+            var f = Open(WriteRecording(dir));
+            Analyse(f);
+            Call(f, "SetDiagnoseReport");
+            // Five refluxes in half an hour of valid monitoring are 240 a day.
+            Assert.Contains("反流次数5次，大于正常", ModulePublic.diagnose_result);
+        }
+
+        [Fact]
         public void FailedAnalysisEndsTheProgressAndTellsWhy()
         {
             var f = Open(WriteRecording(dir));

@@ -106,10 +106,15 @@ namespace Impedance.Tests
             WriteRecording(path);
             using (var frm = Open(path))
             {
-                frm.Size = new System.Drawing.Size(1920, 1040);
+                frm.Size = new System.Drawing.Size(1920, 800);
                 Call(frm, "btnShowMode_ItemClick", frm, null);
                 Call(frm, "Timer1_Tick", frm, EventArgs.Empty);
+                int lowHeight = ClsShowCloundImage.bitmap.Height;
+                // Maximised: as wide as before, but taller.
+                frm.Size = new System.Drawing.Size(1920, 1040);
+                Call(frm, "Timer1_Tick", frm, EventArgs.Empty);
                 Assert.Equal((int)Field(frm, "disp_width"), ClsShowCloundImage.bitmap.Width);
+                Assert.True(ClsShowCloundImage.bitmap.Height > lowHeight);
             }
         }
 
@@ -143,6 +148,55 @@ namespace Impedance.Tests
             var cough = ModulePublic.Event_array.Single(ev => ev.event_id == 1500);
             Assert.True(cough.bflag);
             Assert.Equal("咳嗽", cough.sEventName);
+        }
+
+        [Fact]
+        public void SaveAfterDeletingEventsLeavesNoOldTail()
+        {
+            string path = Path.Combine(dir, "rec.phm"), fresh = Path.Combine(dir, "fresh.phm");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            {
+                Call(frm, "SaveFile");
+                ModulePublic.Event_array = new ModulePublic.EventArray[0];
+                Call(frm, "SaveFile");
+                Assert.True(new ClsData().SolmenoWrite_DataV14(ModulePublic.CurrentlyFileOptionTime, "", "SaveAs", File.Create(fresh)));
+            }
+            Assert.Equal(File.ReadAllBytes(fresh), File.ReadAllBytes(path));
+        }
+
+        [Fact]
+        public void OhmsPresetLeavesAPHChannelsScale()
+        {
+            string path = Path.Combine(dir, "rec.phm");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            using (var scale = new frmAdjustOhms())
+            {
+                ModulePublic.BRect[6].bLeftMouseDown = true;
+                scale.frmAdjustOhms_Load(scale, EventArgs.Empty);
+                int max = ModulePublic.BRect[6].MaxValue;
+                Call(scale, "btn3000_Click", scale, EventArgs.Empty);
+                ModulePublic.BRect[6].bLeftMouseDown = false;
+                Assert.Equal(max, ModulePublic.BRect[6].MaxValue);
+            }
+        }
+
+        [Fact]
+        public void MarkInsertedIntoAChannelWithoutMarks()
+        {
+            string path = Path.Combine(dir, "rec.phm");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            {
+                frm.Show();
+                ModulePublic.bRefluxState = true;
+                ModulePublic.m_ImpedanceReflux = null;
+                closer.Answer = DialogResult.Yes;
+                Call(frm, "InputPicture_Click", frm, EventArgs.Empty);
+                ModulePublic.bRefluxState = false;
+                Assert.True(ModulePublic.m_ImpedanceReflux[0].Single().bflag);
+            }
         }
 
         [Fact]

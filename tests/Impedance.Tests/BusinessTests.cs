@@ -25,8 +25,8 @@ namespace Impedance.Tests
             {
                 var users = new UserBusiness();
                 Assert.False(users.ExistsUserTable());
-                users.CreateUserTable();
-                users.CreateLogTable();
+                Assert.True(users.CreateUserTable());
+                Assert.True(users.CreateLogTable());
                 Assert.True(users.ExistsUserTable() && users.ExistsLogTable());
                 string msg;
                 Assert.Equal(0, users.ExistsUser("doc", "13800000000", out msg));
