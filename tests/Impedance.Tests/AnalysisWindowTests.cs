@@ -195,6 +195,8 @@ namespace Impedance.Tests
                 closer.Answer = DialogResult.Yes;
                 Call(frm, "InputPicture_Click", frm, EventArgs.Empty);
                 ModulePublic.bRefluxState = false;
+                // Insertion mode lasts until the next click on the curve; the next test's drawing must not move its marks.
+                ModulePublic.insertEnsure = false;
                 Assert.True(ModulePublic.m_ImpedanceReflux[0].Single().bflag);
             }
         }
