@@ -2753,6 +2753,7 @@ namespace Impedance
                 ModulePublic.szDataVersion = "SSI";
                 ModulePublic.Event_array = null;
                 ModulePublic.temperatureData = null; //ssi数据没有温度数值
+                ModulePublic.Invalid_data = new bool[ModulePublic.pH_data_length];
                 sr.Close();
                 return true;
             }
@@ -2872,6 +2873,7 @@ namespace Impedance
                 ModulePublic.szDataVersion = "PYTHON";
                 ModulePublic.Event_array = null;
                 ModulePublic.temperatureData = null;
+                ModulePublic.Invalid_data = new bool[ModulePublic.pH_data_length];
                 sr.Close();
                 return true;
             }
@@ -2986,6 +2988,7 @@ namespace Impedance
 
                                 s = r.ReadString();
                                 ModulePublic.temperatureData = null;
+                                ModulePublic.Invalid_data = new bool[ModulePublic.pH_data_length];
                                 if (s != "EVENT ARRAY LENGTH")
                                 {
                                     bchange = true;

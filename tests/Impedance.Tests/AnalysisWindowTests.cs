@@ -212,7 +212,11 @@ namespace Impedance.Tests
                 float[] pH = (float[])ModulePublic.pH_data[0].Clone();
                 Assert.True(new ClsData().SaveAs_SSIdata(File.Create(sph)));
                 ModulePublic.P_data = null;
+                ModulePublic.Invalid_data = null;
                 Call(frm, "btnOpenFile_ItemClick", frm, null);
+                Assert.Empty(closer.Texts);
+                frm.Show();
+                Call(frm, "AnalyseFun");
                 Assert.Empty(closer.Texts);
                 Assert.Equal(pH, ModulePublic.pH_data[0]);
                 Assert.Equal(50, ModulePublic.Impedance_fz);
