@@ -68,8 +68,8 @@ Public Class FrmAcidReflux
         End If
 
         ' txtReportName is only set when Report.xml has a txtReportName element; if it is Nothing,
-        ' this line throws.
-        Report.ControlByName("ReportName").AsStaticBox.Text = txtReportName.Replace("@", "")
+        ' the title is left empty.
+        Report.ControlByName("ReportName").AsStaticBox.Text = If(txtReportName, "").Replace("@", "")
         ' With no episodes, the column title and content rows are hidden so only the header parts
         ' print.
         If refluxBool Then
@@ -115,7 +115,7 @@ Public Class FrmAcidReflux
     End Sub
     Private Sub xmlLoad()
         ' For a StartupPath of C:\app this gives C:\app\Report\Report.xml.
-        Dim xmlDocPath As String = Convert.ToString(Application.StartupPath & "\Report" & Convert.ToString(If(Application.StartupPath.Substring(Application.StartupPath.Length - 1, 1) = "\", "Report.xml", "\Report.xml")))
+        Dim xmlDocPath As String = System.IO.Path.Combine(Application.StartupPath, "Report\Report.xml")
         Dim vReport As System.IO.StreamReader = Nothing
 
         ' Without the file, every setting keeps its default (False or Nothing) and no message is
