@@ -136,6 +136,10 @@ Public Class FrmPatientFieldSet
         Return dt
     End Function
 
+    Private Function TableRowIndex(ByVal dt As DataTable, ByVal gridRowIndex As Integer) As Integer
+        Return dt.Rows.IndexOf(CType(dgPatient.Rows(gridRowIndex).DataBoundItem, DataRowView).Row)
+    End Function
+
     '上移
     Private Sub BtnUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUp.Click
         If dgPatient.CurrentCell.RowIndex <= 0 Then
@@ -143,7 +147,7 @@ Public Class FrmPatientFieldSet
             Exit Sub
         End If
         Dim dt As DataTable = TryCast(dgPatient.DataSource, DataTable)
-        Dim newdt As DataTable = SwapRows(dt, dgPatient.CurrentCell.RowIndex - 1, dgPatient.CurrentCell.RowIndex)
+        Dim newdt As DataTable = SwapRows(dt, TableRowIndex(dt, dgPatient.CurrentCell.RowIndex - 1), TableRowIndex(dt, dgPatient.CurrentCell.RowIndex))
         dgPatient.DataSource = newdt
         dgPatient.CurrentCell = dgPatient.Rows(dgPatient.CurrentCell.RowIndex - 1).Cells(0)
 
@@ -157,7 +161,7 @@ Public Class FrmPatientFieldSet
             Exit Sub
         End If
         Dim dt As DataTable = TryCast(dgPatient.DataSource, DataTable)
-        Dim newdt As DataTable = SwapRows(dt, dgPatient.CurrentCell.RowIndex, dgPatient.CurrentCell.RowIndex + 1)
+        Dim newdt As DataTable = SwapRows(dt, TableRowIndex(dt, dgPatient.CurrentCell.RowIndex), TableRowIndex(dt, dgPatient.CurrentCell.RowIndex + 1))
 
         dgPatient.DataSource = newdt
         dgPatient.CurrentCell = dgPatient.Rows(dgPatient.CurrentCell.RowIndex + 1).Cells(0)
@@ -181,13 +185,13 @@ Public Class FrmPatientFieldSet
             End If
 
             Dim dt As DataTable = TryCast(dgPatient.DataSource, DataTable)
-            Dim checkBoxValue As Object = dt.Rows(dgPatient.CurrentCell.RowIndex).Item("reportShowing")
+            Dim checkBoxValue As Object = dt.Rows(TableRowIndex(dt, dgPatient.CurrentCell.RowIndex)).Item("reportShowing")
             ' The DataTable still holds the value committed before this click, so a shown key
             ' field is put back to True in both the table and the cell.
             If checkBoxValue Then
                 If fieldNameColor = Color.Red Then
                     MessageBox.Show("必填项不能取消！", "提示")
-                    dt.Rows(dgPatient.CurrentCell.RowIndex).Item("reportShowing") = True
+                    dt.Rows(TableRowIndex(dt, dgPatient.CurrentCell.RowIndex)).Item("reportShowing") = True
                     dgPatient.Rows(dgPatient.CurrentCell.RowIndex).Cells("reportShowing").Value = True
                 End If
 
