@@ -89,9 +89,9 @@ Public Class FrmPatientLog
         strPatientInfo.szphPicturePath = allPatientInfo(13)
         '获取studyId，通过studyId获取编辑的诊断结果和结论
         studyId = allPatientInfo(14)
-        ' With a studyId, the stored report replaces the description and result. Without one, the
-        ' user is asked only if an existing description differs from sDiagnosticResults; Cancel
-        ' keeps the old text.
+        ' With a studyId, the stored report replaces the description and result. Without one, an
+        ' empty description takes sDiagnosticResults, and the user is asked only if an existing
+        ' description differs from it; Cancel keeps the old text.
         If Not String.IsNullOrEmpty(studyId) Then
             Dim studyBusiness = New ImpedanceBusiness.StudyBusiness()
             Dim diagnoseReportDt = studyBusiness.GetDiagnoseReportByID(studyId)
@@ -101,6 +101,8 @@ Public Class FrmPatientLog
                 strPatientInfo.ReportDescription = diagnoseReportDt.Rows(0)("诊断结果")?.ToString()
                 strPatientInfo.ReportResult = diagnoseReportDt.Rows(0)("诊断结论")?.ToString()
             End If
+        ElseIf String.IsNullOrEmpty(strPatientInfo.ReportDescription) Then
+            strPatientInfo.ReportDescription = sDiagnosticResults
         ElseIf Not String.IsNullOrEmpty(strPatientInfo.ReportDescription) _
             AndAlso strPatientInfo.ReportDescription <> sDiagnosticResults Then
             Dim res = MessageBox.Show("该检测已存在诊断结果，是否覆盖?", "操作提示",
@@ -229,7 +231,7 @@ Public Class FrmPatientLog
 
     Private Sub xmlLoadDes()
         ' With a StartupPath of C:\App the file read is C:\App\Report\ReportDes.xml.
-        Dim xmlPath As String = Convert.ToString(Application.StartupPath) + "\Report" + Convert.ToString(If(Application.StartupPath.Substring(Application.StartupPath.Length - 1, 1) = "\", "ReportDes.xml", "\ReportDes.xml"))
+        Dim xmlPath As String = Path.Combine(Application.StartupPath, "Report", "ReportDes.xml")
         If File.Exists(xmlPath) Then
             Try
                 Dim xmlDoc As New XmlDocument()
