@@ -52,7 +52,7 @@ Public Class FrmPrint
             MessageBox.Show("continueRecordingTime 数组长度不够，必须初始化为 allPatientInfo(3) ！")
             Exit Function
         End If
-        If refluxAnalysis.GetLength(0) <> 7 AndAlso refluxAnalysis.GetLength(1) <> 5 Then
+        If refluxAnalysis.GetLength(0) < 7 OrElse refluxAnalysis.GetLength(1) < 5 Then
             MessageBox.Show("refluxAnalysis 数组长度不够，必须初始化为 refluxAnalysis(6,4) ！")
             Exit Function
         End If
@@ -60,15 +60,13 @@ Public Class FrmPrint
             MessageBox.Show("deMessterAnalysis 数组长度不够，必须初始化为 deMessterAnalysis(5) ！")
             Exit Function
         End If
-        If impedanceReflux.GetLength(0) <> 4 AndAlso impedanceReflux.GetLength(1) <> 4 Then
+        If impedanceReflux.GetLength(0) < 4 OrElse impedanceReflux.GetLength(1) < 4 Then
             MessageBox.Show("impedanceReflux 数组长度不够，必须初始化为 impedanceReflux(3,3) ！")
             Exit Function
         End If
         ' An impedance result with at most one row hides the RH6 header later. The flag is set
         ' even if the column check below then rejects the call.
-        If impedanceRefluxResult.GetLength(0) <= 1 Then
-            impedanceRefluxBool = True
-        End If
+        impedanceRefluxBool = (impedanceRefluxResult.GetLength(0) <= 1)
         If impedanceRefluxResult.GetLength(1) <> 10 Then
             MessageBox.Show("反流数据不完整，无法创建报告 ！")
             Exit Function
@@ -79,22 +77,20 @@ Public Class FrmPrint
         If String.IsNullOrEmpty(sCatheterType) Then
             Me.sCatheterType = catheterType
         End If
-        If medHopkins.GetLength(0) <> 4 AndAlso medHopkins.GetLength(1) <> 13 Then
+        If medHopkins.GetLength(0) < 4 OrElse medHopkins.GetLength(1) < 13 Then
             MessageBox.Show("medHopkins 数组长度不够，必须初始化为 medHopkins(3,12) ！")
             Exit Function
         End If
-        If refluxResultNormalValue1.GetLength(0) <> 3 AndAlso refluxResultNormalValue1.GetLength(1) <> 5 Then
+        If refluxResultNormalValue1.GetLength(0) < 3 OrElse refluxResultNormalValue1.GetLength(1) < 5 Then
             MessageBox.Show("refluxResultNormalValue1 数组长度不够，必须初始化为 refluxResultNormalValue1(2,4) ！")
             Exit Function
         End If
-        If refluxResultNormalValue2.GetLength(0) <> 3 AndAlso refluxResultNormalValue2.GetLength(1) <> 3 Then
+        If refluxResultNormalValue2.GetLength(0) < 3 OrElse refluxResultNormalValue2.GetLength(1) < 3 Then
             MessageBox.Show("refluxResultNormalValue2 数组长度不够，必须初始化为 refluxResultNormalValue2(2,2) ！")
             Exit Function
         End If
         ' A log with at most one row hides the RF10 footer.
-        If patientLogs.GetLength(0) <= 1 Then
-            logBool = True
-        End If
+        logBool = (patientLogs.GetLength(0) <= 1)
 
         '成人0 儿童1
         Module1.iAdultOrChild = iAdultOrChild
@@ -581,6 +577,7 @@ Public Class FrmPrint
                         End If
                         '登记日期时要从系统中截取时间段，数据库中保存的是日期和时间,"yyyy-MM-dd"
                         Report.ControlByName("FH" & i.ToString("00")).AsStaticBox.Text = dtPatientFields.Rows(ind).Item("showName").ToString & "：" & detectionDateStr
+                        Continue For
                     End If
 
                     Report.ControlByName("FH" & i.ToString("00")).AsStaticBox.Text = dtPatientFields.Rows(ind).Item("showName").ToString & "：" & If(dtPatient.Rows.Count = 0, "", dtPatient.Rows(0)(patiFieldName)).ToString
