@@ -151,6 +151,7 @@ Public Class FrmSetup
                 ' 1200×800 is refused.
                 If FWidth > 1000 OrElse FHeight > 1000 Then
                     MessageBox.Show("上传医院LOGO图片尺寸宽度和高度不大于1000pix")
+                    img.Dispose()
                     Exit Sub
                 End If
                 PictureBox1.BackgroundImage = img
@@ -678,6 +679,7 @@ Public Class FrmSetup
                 Dim FHeight As Integer = img.Height
                 If FWidth > 1000 OrElse FHeight > 1000 Then
                     MessageBox.Show("上传签名图片尺寸宽度和高度不大于1000pix")
+                    img.Dispose()
                     Exit Sub
                 End If
                 picSign.BackgroundImage = img
@@ -760,6 +762,7 @@ Public Class FrmSetup
                 Dim FHeight As Integer = img.Height
                 If FWidth > 1000 OrElse FHeight > 1000 Then
                     MessageBox.Show("上传签名图片尺寸宽度和高度不大于1000pix")
+                    img.Dispose()
                     Exit Sub
                 End If
 
