@@ -238,7 +238,7 @@ Public Class FrmPrint
             End If
 
             '修改报告名称
-            Report.ControlByName("ReportName").AsStaticBox.Text = txtReportName.Replace("@", "食管")
+            Report.ControlByName("ReportName").AsStaticBox.Text = If(txtReportName, "").Replace("@", "食管")
 
             '报告的医生签名
             If CkbSign = True Then
@@ -534,7 +534,7 @@ Public Class FrmPrint
             End If
 
             '修改报告名称
-            Report.ControlByName("ReportName").AsStaticBox.Text = txtReportName.Replace("@", "咽喉")
+            Report.ControlByName("ReportName").AsStaticBox.Text = If(txtReportName, "").Replace("@", "咽喉")
 
             '报告的医生签名
             If CkbSign = True Then
