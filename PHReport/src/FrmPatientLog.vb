@@ -30,13 +30,13 @@ Public Class FrmPatientLog
         ElseIf continueRecordingTime.Length <> 4 Then
             MessageBox.Show("continueRecordingTime 数组长度不够，必须初始化为 allPatientInfo(3) ！")
             Return False
-        ElseIf refluxAnalysis.GetLength(0) <> 7 AndAlso refluxAnalysis.GetLength(1) <> 5 Then
+        ElseIf refluxAnalysis.GetLength(0) < 7 OrElse refluxAnalysis.GetLength(1) < 5 Then
             MessageBox.Show("refluxAnalysis 数组长度不够，必须初始化为 refluxAnalysis(6,4) ！")
             Return False
         ElseIf deMessterAnalysis.Length <> 6 Then
             MessageBox.Show("deMessterAnalysis 数组长度不够，必须初始化为 deMessterAnalysis(5) ！")
             Return False
-        ElseIf impedanceReflux.GetLength(0) <> 4 AndAlso impedanceReflux.GetLength(1) <> 4 Then
+        ElseIf impedanceReflux.GetLength(0) < 4 OrElse impedanceReflux.GetLength(1) < 4 Then
             MessageBox.Show("impedanceReflux 数组长度不够，必须初始化为 impedanceReflux(3,3) ！")
             Return False
         End If
@@ -51,13 +51,13 @@ Public Class FrmPatientLog
         End If
         sCatheterType = catheterType
 
-        If medHopkins.GetLength(0) <> 4 AndAlso medHopkins.GetLength(1) <> 13 Then
+        If medHopkins.GetLength(0) < 4 OrElse medHopkins.GetLength(1) < 13 Then
             MessageBox.Show("medHopkins 数组长度不够，必须初始化为 medHopkins(3,12) ！")
             Return False
-        ElseIf refluxResultNormalValue1.GetLength(0) <> 3 AndAlso refluxResultNormalValue1.GetLength(1) <> 5 Then
+        ElseIf refluxResultNormalValue1.GetLength(0) < 3 OrElse refluxResultNormalValue1.GetLength(1) < 5 Then
             MessageBox.Show("refluxResultNormalValue1 数组长度不够，必须初始化为 refluxResultNormalValue1(2,4) ！")
             Return False
-        ElseIf refluxResultNormalValue2.GetLength(0) <> 3 AndAlso refluxResultNormalValue2.GetLength(1) <> 3 Then
+        ElseIf refluxResultNormalValue2.GetLength(0) < 3 OrElse refluxResultNormalValue2.GetLength(1) < 3 Then
             MessageBox.Show("refluxResultNormalValue2 数组长度不够，必须初始化为 refluxResultNormalValue2(2,2) ！")
             Return False
         End If
