@@ -179,6 +179,23 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub FrmPatientFieldSet_MovesUpTheChosenRowOfASortedGrid()
+        Using closer As New DialogCloser
+            Dim f As New FrmPatientFieldSet
+            Handler(f, "FrmPatientFieldSet_Load")
+            Dim grid As DataGridView = Ctl(Of DataGridView)(f, "dgPatient")
+            ' 按列头排序后，表格的行序不再是数据表的行序
+            grid.Sort(grid.Columns("reportShowing"), System.ComponentModel.ListSortDirection.Ascending)
+            Dim first As String = CStr(grid.Rows(0).Cells("fieldName").Value), second As String = CStr(grid.Rows(1).Cells("fieldName").Value)
+            grid.CurrentCell = grid.Rows(1).Cells(0)
+            Handler(f, "BtnUp_Click")
+            Assert.Equal({second, first}, {CStr(grid.Rows(0).Cells("fieldName").Value), CStr(grid.Rows(1).Cells("fieldName").Value)})
+            f.Close()
+        End Using
+        IO.File.Delete("config.json")
+    End Sub
+
+    <Fact>
     Public Sub FrmPatientFieldSet_RefusesMoreThanTwelveFields()
         Using closer As New DialogCloser
             Dim f As New FrmPatientFieldSet
