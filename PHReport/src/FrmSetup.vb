@@ -387,14 +387,14 @@ Public Class FrmSetup
             objXmlTextWriter.WriteElementString("RbImg", Convert.ToString(Me.RbImg.Checked))
             objXmlTextWriter.WriteElementString("RbText", Convert.ToString(Me.RbText.Checked))
             objXmlTextWriter.WriteElementString("CkbSign", Convert.ToString(Me.ckbSign.Checked))
-            objXmlTextWriter.WriteElementString("doctorSignImg", Convert.ToString(Me.doctorSignImg))
-            objXmlTextWriter.WriteElementString("doctorSignTxt", Convert.ToString(Me.txtSign.Text))
+            objXmlTextWriter.WriteElementString("doctorSignImg", Me.doctorSignImg)
+            objXmlTextWriter.WriteElementString("doctorSignTxt", Me.txtSign.Text)
             objXmlTextWriter.WriteElementString("RbSignPic", Convert.ToString(Me.rbSignPic.Checked))
             objXmlTextWriter.WriteElementString("RbSignTxt", Convert.ToString(Me.rbSignTxt.Checked))
             '操作者信息
             objXmlTextWriter.WriteElementString("CkbSignOperator", Convert.ToString(Me.ckbSignOperator.Checked))
-            objXmlTextWriter.WriteElementString("doctorSignImgOperator", Convert.ToString(Me.doctorSignImgOperator))
-            objXmlTextWriter.WriteElementString("doctorSignTxtOperator", Convert.ToString(Me.txtSignOperator.Text))
+            objXmlTextWriter.WriteElementString("doctorSignImgOperator", Me.doctorSignImgOperator)
+            objXmlTextWriter.WriteElementString("doctorSignTxtOperator", Me.txtSignOperator.Text)
             objXmlTextWriter.WriteElementString("RbSignPicOperator", Convert.ToString(Me.rbSignPicOperator.Checked))
             objXmlTextWriter.WriteElementString("RbSignTxtOperator", Convert.ToString(Me.rbSignTxtOperator.Checked))
 
