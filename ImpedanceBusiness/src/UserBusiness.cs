@@ -123,8 +123,7 @@ namespace ImpedanceBusiness
                 return false;
             for (int i = 0; i < dtCheck.Rows.Count; i++)
             {
-                if (CommonHelper.GetPassword(CommonHelper.GetSqlString(dtCheck.Rows[i]["userName"].ToString()), CommonHelper.GetSqlString(password)) == dtCheck.Rows[i]["passWord"].ToString()
-                    || CommonHelper.GetSqlString(password) == dtCheck.Rows[i]["passWord"].ToString())
+                if (CommonHelper.GetPassword(CommonHelper.GetSqlString(dtCheck.Rows[i]["userName"].ToString()), CommonHelper.GetSqlString(password)) == dtCheck.Rows[i]["passWord"].ToString())
                 {
                     if (CommonHelper.GetSqlString(password) == dtCheck.Rows[i]["passWord"].ToString()) encrypted = true;
                     userName = dtCheck.Rows[i]["userName"].ToString();

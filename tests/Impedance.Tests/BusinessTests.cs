@@ -44,6 +44,7 @@ namespace Impedance.Tests
                 Assert.True(users.ResetUserPassword("13800000000", "new"));
                 Assert.True(users.LoginUser("doc", "new"));
                 Assert.False(users.LoginUser("doc", "pw'1"));
+                Assert.False(users.LoginUser("doc", CommonHelper.GetPassword("doc", "new")));
                 Assert.False(users.ResetUserPassword("13700000000", "new"));
             }
         }
