@@ -262,6 +262,8 @@ namespace Impedance
 
         private void btnSearch_Click(object sender, EventArgs e)
         {
+            // A new search starts at its first page.
+            bindingNavigatorPositionItem.Text = "1";
             LoadData();
         }
 
@@ -543,10 +545,10 @@ namespace Impedance
 
         private void bindingNavigatorPositionItem_KeyPress(object sender, KeyPressEventArgs e)
         {
-            // Enter (key code 13) in the page box runs the search for the typed page.
+            // Enter (key code 13) in the page box loads the typed page.
             if (e.KeyChar == 13)
             {
-                btnSearch.PerformClick();
+                LoadData();
             }
         }
 

@@ -72,6 +72,11 @@ namespace Impedance.Tests
                 Assert.Equal(1, ((BindingSource)Field(main, "bdsPatient")).Count);
                 Assert.Equal("2", ((ToolStripItem)Field(main, "bindingNavigatorPositionItem")).Text);
                 Assert.Empty(closer.Texts);
+
+                // A new search from page 2 shows its one page of matches.
+                Set(main, "edtCode", "P007");
+                Call(main, "btnSearch_Click", main, EventArgs.Empty);
+                Assert.Equal("P007", ((Label)Field(main, "lblCode")).Text);
             }
         }
 
