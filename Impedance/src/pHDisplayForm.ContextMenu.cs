@@ -1064,7 +1064,7 @@ namespace Impedance
                 // unfiltered.
                 for (int k = 0; k <= ModulePublic.Impedance_channel_number - 1; k++)
                 {
-                    for (int j = itemp + 1; j < ModulePublic.Impedance_data_length - itemp; j++)
+                    for (int j = itemp; j < ModulePublic.Impedance_data_length - itemp; j++)
                     {
                         th[k] = th[k] - ModulePublic.Impedance_data[k][j - itemp] + ModulePublic.Impedance_data[k][j];
 
@@ -1087,7 +1087,7 @@ namespace Impedance
                 for (int k = 0; k <= ModulePublic.pH_channel_number - 1; k++)
                 {
                     float[] raw = (float[])ModulePublic.pH_data[k].Clone();
-                    for (int j = itemp + 1; j < ModulePublic.pH_data_length - itemp; j++)
+                    for (int j = itemp; j < ModulePublic.pH_data_length - itemp; j++)
                     {
                         th[k] = th[k] - raw[j - itemp] + raw[j];
                         ModulePublic.pH_data[k][j] = th[k] / ModulePublic.iMoveFilterWindowlength;

@@ -245,6 +245,9 @@ namespace Impedance.Tests
             Assert.InRange(ph.Min(), 2.5f - 1e-3f, 6f);
             Assert.InRange(ph.Max(), 2.5f, 6f + 1e-3f);
             Assert.InRange(ph[AcidStarts[0] * Fz], 2.6f, 5.9f);
+            // Each filtered impedance sample is the mean of the window that ends at it.
+            int w = ModulePublic.iMoveFilterWindowlength, j = 10 * Fz;
+            Assert.Equal(ModulePublic.Impedance_data[0].Skip(j - w + 1).Take(w).Average(), ModulePublic.P_data[0][j], 1);
         }
 
         [Fact]
