@@ -767,7 +767,9 @@ namespace Impedance
                     {
                         // The PSPW slot shares its index with the matching reflux. The new mark is
                         // 6 s wide and centred on the cursor; at 50 Hz with iNo 10000 it gives
-                        // start 9850 and length 300.
+                        // start 9850 and length 300. Before any PSPW analysis there are no slots
+                        // yet, so one is made for each reflux.
+                        if (ModulePublic.sumImpedancePSPW == null) ModulePublic.sumImpedancePSPW = new ModulePublic.ImpedancePSPW[ModulePublic.sumImpedanceReflux.Length];
                         if (ic < ModulePublic.sumImpedancePSPW.Length)
                         {
                             ModulePublic.sumImpedancePSPW[ic].bflag = true;

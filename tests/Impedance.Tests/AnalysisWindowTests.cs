@@ -202,6 +202,26 @@ namespace Impedance.Tests
         }
 
         [Fact]
+        public void PSPWAddedBehindARefluxOfTheOpenedFile()
+        {
+            string path = Path.Combine(dir, "rec.phm");
+            WriteRecording(path);
+            using (var frm = Open(path))
+            {
+                // The cursor stands 20 s after the end of the recording's one reflux mark.
+                ModulePublic.r_dataStart = 0;
+                long cursor = (long)Field(frm, "fdisplayDatalength") / 2;
+                typeof(pHDisplayForm).GetField("select_x", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(frm, 100f + (int)Field(frm, "disp_width") / 2);
+                ModulePublic.sumImpedanceReflux = new[] { new ModulePublic.ImpedanceReflux { istart = cursor - 20 * 50 - 100, ilength = 100, bflag = true, bShow = true } };
+                ModulePublic.sumImpedancePSPW = null;
+                Call(frm, "AddPSPW");
+                Assert.True(ModulePublic.sumImpedancePSPW.Single().bflag);
+                ModulePublic.sumImpedanceReflux = null;
+                ModulePublic.sumImpedancePSPW = null;
+            }
+        }
+
+        [Fact]
         public void SaveAsSphThenOpenGivesTheSamePH()
         {
             string path = Path.Combine(dir, "rec.phm"), sph = Path.Combine(dir, "rec.sph");
