@@ -124,8 +124,9 @@ namespace Impedance
 
         /// <summary>
         /// T must be an enum type, otherwise Enum.Parse throws. itemValue must be non-null and
-        /// match a member name exactly, since case counts, or be a number. An unknown name throws
-        /// ArgumentException. A member with no Description attribute returns its own name.
+        /// match a member name exactly, since case counts, or be a number. An unknown name, or a
+        /// number that no member has, throws ArgumentException. A member with no Description
+        /// attribute returns its own name.
         /// </summary>
         public static string ConvertEnumToString<T>(string itemValue)
         {
@@ -133,8 +134,9 @@ namespace Impedance
 
             string s = o.ToString();
             // Looks up the field named by the parsed value's text. This only finds a field when
-            // that text is a single defined member name.
+            // that text is a single defined member name; any other value is refused.
             FieldInfo fi = o.GetType().GetField(s);
+            if (fi == null) throw new ArgumentException("Requested value '" + itemValue + "' was not found.", "itemValue");
             Object[] attrs = fi.GetCustomAttributes(typeof(System.ComponentModel.DescriptionAttribute), false);
             if (attrs.Length == 0) return s;
             else

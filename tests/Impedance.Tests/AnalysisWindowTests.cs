@@ -148,6 +148,8 @@ namespace Impedance.Tests
             var cough = ModulePublic.Event_array.Single(ev => ev.event_id == 1500);
             Assert.True(cough.bflag);
             Assert.Equal("咳嗽", cough.sEventName);
+            // An event code that no member has is refused as an unknown name is.
+            Assert.Throws<ArgumentException>(() => pHDisplayForm.GetDescription("1234"));
         }
 
         [Fact]
