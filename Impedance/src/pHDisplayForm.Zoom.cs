@@ -137,10 +137,10 @@ namespace Impedance
                         return;
                     }
                     fdisplayDatalength = newlength2;
-                    // Whole samples per pixel, truncated. Here it is used instead of
-                    // fdisplayDatalength to place the window and to work out the scroll range.
+                    // Whole samples per pixel, truncated, for the scrollbar's small step. The
+                    // window is placed and the scroll range worked out from fdisplayDatalength.
                     istep = (int)((double)fdisplayDatalength / disp_width);
-                    imove = ix - disp_width * istep / 2;
+                    imove = ix - fdisplayDatalength / 2;
                     if (imove < 0)
                     {
                         imove = 0;
@@ -150,7 +150,7 @@ namespace Impedance
                     // Last start index the scrollbar may reach. The last 10 samples are always
                     // held back from the visible window, and this margin recurs in every zoom
                     // path.
-                    t = ModulePublic.pH_data[0].Length - 10 - disp_width * istep;
+                    t = ModulePublic.pH_data[0].Length - 10 - fdisplayDatalength;
                     break;
                 case "ZoomOut":
                     ix = ModulePublic.r_dataStart + fdisplayDatalength / 2;
@@ -165,13 +165,13 @@ namespace Impedance
 
                     fdisplayDatalength = newlength;
                     istep = (int)((double)fdisplayDatalength / disp_width);
-                    imove = ix - disp_width * istep / 2;
+                    imove = ix - fdisplayDatalength / 2;
                     if (imove < 0)
                     {
                         imove = 0;
                     }
                     ModulePublic.r_dataStart = (int)imove;
-                    t = ModulePublic.pH_data[0].Length - 10 - disp_width * istep;
+                    t = ModulePublic.pH_data[0].Length - 10 - fdisplayDatalength;
                     break;
                 default:
                     break;
@@ -181,19 +181,15 @@ namespace Impedance
             if (t <= 0)
             {
                 ModulePublic.r_dataStart = 0;
-                // t is reset here, but t is not read again after this branch.
+                // As in ZoomAll, the scrollbar gets a range of 1.
                 t = 1;
             }
             else if (ModulePublic.r_dataStart > t)
             {
-                // Pulls the start back so the window does not run past the end of the data. The
-                // scrollbar is only re-synced in the else branch.
+                // Pulls the start back so the window does not run past the end of the data.
                 ModulePublic.r_dataStart = (int)t;
             }
-            else
-            {
-                FHcrollBarV(HScrollBar1, ModulePublic.r_dataStart, t, istep);
-            }
+            FHcrollBarV(HScrollBar1, ModulePublic.r_dataStart, t, istep);
         }
         /// <summary>
         /// 波形显示压缩
@@ -295,9 +291,8 @@ namespace Impedance
                         long newlength = Convert.ToInt64(fdisplayDatalength * 2);
                         if (newlength >= ModulePublic.pH_data[0].Length)
                         {
-                            // This cap uses the full length, not length - 10, so the t below can
-                            // become negative and send the view back to the start.
-                            newlength = ModulePublic.pH_data[0].Length;
+                            // Caps the length at the whole record minus the 10-sample margin.
+                            newlength = ModulePublic.pH_data[0].Length - 10;
                         }
 
                         // The centre has to be taken before fdisplayDatalength is replaced,
@@ -398,23 +393,19 @@ namespace Impedance
                 default:
                     break;
             }
-            // t <= 0 means the window is at least as long as the usable data, so scrolling is
-            // collapsed to a single position. The function reports false, and the view is not
-            // redrawn here.
-            if (t <= 0)
+            // t < 0 means the window is longer than the usable data, so scrolling is collapsed to
+            // a single position. The function reports false, and the view is not redrawn here.
+            if (t < 0)
             {
                 ModulePublic.r_dataStart = 0;
                 t = 0;
                 FHcrollBarV(HScrollBar1, ModulePublic.r_dataStart, t, istep);
                 return false;
             }
-            else if (ModulePublic.r_dataStart > t)
-            {
-                ModulePublic.r_dataStart = (int)t;
-                return false;
-            }
             else
             {
+                // A start past the last one allowed is pulled back, and the new scale is shown.
+                if (ModulePublic.r_dataStart > t) ModulePublic.r_dataStart = (int)t;
                 // iShowRate is pixels per second, that is the sample rate divided by samples per
                 // pixel. With Impedance_fz = 50 and istep = 10 it is 5. The guard replaces 0 or a
                 // negative value.

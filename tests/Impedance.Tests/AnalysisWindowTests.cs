@@ -96,6 +96,29 @@ namespace Impedance.Tests
                 int start = ModulePublic.r_dataStart;
                 Call(frm, "PictureWave_MouseWheel", frm, new MouseEventArgs(MouseButtons.None, 0, 0, 0, 120));
                 Assert.True(ModulePublic.r_dataStart > start);
+
+                // Near the end, a zoom-out pulls the start back and still shows the new scale.
+                long last = ModulePublic.pH_data[0].Length - 10;
+                var bar = (HScrollBar)Field(frm, "HScrollBar1");
+                ModulePublic.r_dataStart = (int)(last - (long)Field(frm, "fdisplayDatalength"));
+                Assert.True((bool)Call(frm, "ChangeDisplayZoom", "ZoomOut"));
+                Assert.Equal(last, ModulePublic.r_dataStart + (long)Field(frm, "fdisplayDatalength"));
+                Assert.Equal(ModulePublic.r_dataStart, bar.Maximum);
+
+                // So does a box of 1.9 widths at the end.
+                int width = (int)Field(frm, "disp_width");
+                ModulePublic.r_dataStart = (int)(last - (long)Field(frm, "fdisplayDatalength"));
+                long box = (long)(width * 1.9 * width / (long)Field(frm, "fdisplayDatalength"));
+                Call(frm, "MoveChangeDisplayZoom", "ZoomIn", 100L + width - box, 100L + width);
+                Assert.Equal(last, ModulePublic.r_dataStart + (long)Field(frm, "fdisplayDatalength"));
+                Assert.Equal(ModulePublic.r_dataStart, bar.Maximum);
+
+                // Zooming out to the whole record leaves the wheel a start inside the data.
+                while ((long)Field(frm, "fdisplayDatalength") < last)
+                    Assert.True((bool)Call(frm, "ChangeDisplayZoom", "ZoomOut"));
+                Assert.Equal(last, (long)Field(frm, "fdisplayDatalength"));
+                Call(frm, "PictureWave_MouseWheel", frm, new MouseEventArgs(MouseButtons.None, 0, 0, 0, 120));
+                Assert.True(ModulePublic.r_dataStart >= 0);
             }
         }
 
