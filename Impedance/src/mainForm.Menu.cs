@@ -753,8 +753,15 @@ namespace Impedance
                 if (saveFileDialog1.ShowDialog() == DialogResult.OK)
                 {
                     string path = saveFileDialog1.FileName;
-                    File.Copy(localdatapath, path,true);
-                    MessageBox.Show("数据导出成功！", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                    try
+                    {
+                        File.Copy(localdatapath, path,true);
+                        MessageBox.Show("数据导出成功！", "信息提示", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                    }
+                    catch (Exception ex)
+                    {
+                        CommonHelper.ShowMessage(ex.Message, "信息提示");
+                    }
                 }
                 else
                 {
@@ -828,8 +835,10 @@ namespace Impedance
                     }
                 }
             }
-            catch
-            { }
+            catch (Exception ex)
+            {
+                CommonHelper.ShowMessage(ex.Message, "信息提示");
+            }
         }
         private string MovepHdata(string patientID)
         {

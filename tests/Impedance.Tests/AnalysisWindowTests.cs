@@ -291,6 +291,13 @@ namespace Impedance.Tests
                     var bdsPatient = (BindingSource)Field(main, "bdsPatient");
                     bdsPatient.Position = bdsPatient.Find("病人编号", "P01");
 
+                    // A move that can't write the new file says why and leaves the study where it was.
+                    Directory.CreateDirectory(moved);
+                    Call(main, "ToolStripMenuItem_MoveTo_Click", main, EventArgs.Empty);
+                    Directory.Delete(moved);
+                    Assert.Contains(moved, closer.Texts.Last());
+                    Assert.Equal("90001.phm", new StudyBusiness().GetStudyByPID("P01").Rows[0]["数据路径"]);
+
                     Call(main, "ToolStripMenuItem_MoveTo_Click", main, EventArgs.Empty);
 
                     Assert.Contains("数据转移成功！", closer.Texts);
@@ -304,6 +311,39 @@ namespace Impedance.Tests
             {
                 File.Delete(src);
                 File.Delete(moved);
+            }
+        }
+
+        [Fact]
+        public void RecordingExportedAsACopy()
+        {
+            string phfiles = Path.Combine(Application.StartupPath, "phfiles");
+            Directory.CreateDirectory(phfiles);
+            string src = Path.Combine(phfiles, "90002.phm");
+            WriteRecording(src);
+            try
+            {
+                using (new TempDatabase())
+                using (var main = new mainForm())
+                {
+                    new PatientBusiness().AddPatient(new PatientEntity { Code = "P01", Name = "王1", Age = 40 });
+                    new StudyBusiness().AddStudy(new StudyEntity { OperateCode = "90002", PatientCode = "P01", DataPath = "90002.phm", StartTime = "20240105093015" });
+                    main.getLoadData();
+                    closer.FileName = Path.Combine(dir, "copy.phm");
+                    Call(main, "ToolStripMenuItem_Export_Click", main, EventArgs.Empty);
+                    Assert.Equal("数据导出成功！", closer.Texts.Last());
+                    Assert.Equal(File.ReadAllBytes(src), File.ReadAllBytes(closer.FileName));
+
+                    // A recording gone from its folder is reported, and the handler ends.
+                    File.Delete(src);
+                    closer.FileName = Path.Combine(dir, "copy2.phm");
+                    Call(main, "ToolStripMenuItem_Export_Click", main, EventArgs.Empty);
+                    Assert.Contains("90002.phm", closer.Texts.Last());
+                }
+            }
+            finally
+            {
+                File.Delete(src);
             }
         }
     }
