@@ -125,7 +125,6 @@ namespace ImpedanceBusiness
             {
                 if (CommonHelper.GetPassword(CommonHelper.GetSqlString(dtCheck.Rows[i]["userName"].ToString()), CommonHelper.GetSqlString(password)) == dtCheck.Rows[i]["passWord"].ToString())
                 {
-                    if (CommonHelper.GetSqlString(password) == dtCheck.Rows[i]["passWord"].ToString()) encrypted = true;
                     userName = dtCheck.Rows[i]["userName"].ToString();
                     phoneNumber = dtCheck.Rows[i]["phoneNumber"].ToString();
                     return true;
